@@ -1,0 +1,43 @@
+Option Strict Off
+Option Explicit On
+
+Friend Class frmDialUp
+	Inherits System.Windows.Forms.Form
+	
+
+	''' <summary>
+	''' Dials the connection named by the item at the selected index; text typed into the box is
+	''' ignored.
+	''' </summary>
+	Private Sub cmdDial_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDial.Click
+
+		' start new dialup session
+		On Error GoTo ehDialerr
+		Dim x As Integer
+        x = Shell("start /wait Rundll32.exe rnaui.dll,RnaDial " & Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemString(cmbDialNames, cmbDialNames.SelectedIndex), AppWinStyle.MaximizedFocus)
+		Exit Sub
+ehDialerr: 
+        ErrHnd("frmDialup-C lick " & Err.Description)
+		' Resume Next lands on Exit Sub, so the handler ends after logging.
+		Resume Next
+	End Sub
+	
+	Private Sub frmDialUp_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+		On Error GoTo DialerrHlod
+		' Hebrew gets right-to-left layout; every other language gets left-to-right.
+		Select Case TheLanguage
+			Case "HE"
+				Me.RightToLeft = 1
+			Case Else
+				Me.RightToLeft = 0
+		End Select
+		Me.Text = Msg(3)
+		cmdDial.Text = Msg(5)
+
+DialLoadDone:
+		Exit Sub
+DialerrHlod: 
+        ErrHnd("frmDialup-Load" & Err.Description)
+		Resume DialLoadDone
+	End Sub
+End Class
