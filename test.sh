@@ -1,0 +1,16 @@
+#!/usr/bin/env bash
+# Builds every part and runs all tests under Mono, with the stand-in server started for them.
+set -euo pipefail
+cd "$(dirname "$0")"
+PORT=${PORT:-8099}
+export MONO_IOMAP=all
+for p in 001_part/src 001_part/example 001_part/tests stubs/server; do
+  dotnet build "$p" -v q -nologo
+done
+mkdir -p /usr/share/eWellavio
+mono stubs/server/bin/Debug/net48/StandInServer.exe "$PORT" > /tmp/standin-server.log 2>&1 &
+SERVER=$!
+trap 'kill $SERVER 2>/dev/null || true' EXIT
+sleep 1
+RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
+http_proxy=http://127.0.0.1:$PORT mono "$RUNNER" 001_part/tests/bin/Debug/net48/DataForm.Tests.dll
