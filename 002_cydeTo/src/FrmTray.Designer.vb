@@ -82,6 +82,7 @@
         Me.MenuStrip = New System.Windows.Forms.MenuStrip
         Me.TimerBlockedHours = New System.Windows.Forms.Timer(Me.components)
         Me.TimerComponentsAlive = New System.Windows.Forms.Timer(Me.components)
+        Me.Timer_Day = New System.Windows.Forms.Timer(Me.components)
         Me.Inet = New AxInetCtlsObjects.AxInet
         Me.Inet_Tray = New AxInetCtlsObjects.AxInet
         Me.MainMenu1.SuspendLayout()
@@ -330,6 +331,11 @@
         'TimerBlockedHours
         '
         '
+        'Timer_Day
+        '
+        Me.Timer_Day.Enabled = True
+        Me.Timer_Day.Interval = 60000
+        '
         'TimerComponentsAlive
         '
         '
@@ -397,6 +403,7 @@
     Friend WithEvents mnuDoSettings As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDoCube As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TimerComponentsAlive As System.Windows.Forms.Timer
+    Friend WithEvents Timer_Day As System.Windows.Forms.Timer
     Friend WithEvents mnuUpdateApp As System.Windows.Forms.ToolStripMenuItem
 #End Region
 End Class

@@ -445,7 +445,7 @@ ErrHandler:
     End Sub
 
 
-    Private Sub Timer_Day_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Timer_Day_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer_Day.Tick
 
 
         TheMinutes = TheMinutes + 1

@@ -189,6 +189,8 @@ Module Globals_Renamed
     Public USER_PERSONAL_PORTAL As Boolean
     Public USER_PROFESSIONAL_PORTAL As Boolean
     Public USER_GUR As Boolean
+    Public USER_BELZ As Boolean
+    Public USER_BOYAN As Boolean
     Public USER_VAADA As Boolean
     Public USER_USA As Boolean
     Public USER_TORVELOR As Boolean
@@ -479,6 +481,24 @@ Module Globals_Renamed
     Public bWellavioEdition As Boolean
 
     Public WellavioProxy As String
+
+    'the Inet control every page is read through (frmMain.Inet once the program has started)
+    Public TheInet As AxInetCtlsObjects.AxInet
+
+    Public IMFPath As String
+    Public Const Application_Name As String = "cydeTo"
+
+    'the server's address ("http://" & ServerIP & "/") and its two fall-backs
+    Public WELLAVIO_IP_INIT As String
+    Public Const SECONDARY_WELLAVIO_IP_INIT As String = "http://203.0.113.11/"
+    Public Const TERTIARY_WELLAVIO_IP_INIT As String = "http://203.0.113.12/"
+    Public Const DEFAULT_SERVER_IP As String = "203.0.113.10"
+
+    Public Enum enum_init_result
+        Success = 0
+        no_session = 1
+        error_exit_with_message = 2
+    End Enum
 
     ' Special folder (CSIDL) constants
     Public Const CSIDL_ADMINTOOLS As Long = 48

@@ -2,12 +2,6 @@ Option Strict Off
 Option Explicit On
 Partial Module Utils
 
-    Private Const errInvalidKeyLength As Integer = &HFE4D 'cannot be zero length
-    Private Const errInvalidKey As Integer = &HFE4E
-    Private Const errInvalidSize As Integer = &HFE4F
-    Private Const errKeyMissing As Integer = &HFF17
-    Private Const errCipherTextMissing As Integer = &HFF19
-
     Public Sub PutinTray(ByVal Origin As String, Optional ByRef MessageTray As String = "")
 
         Dim MsgTitre As String

@@ -74,7 +74,7 @@ Friend Class frmAddAddress
 							' gives KeyP4; none is added at bound 9.
 							If UBound(Key, 2) <> 9 Then
 								KeyP = "KeyP" & CStr(UBound(Key, 2) + 1)
-								mRegTool.CreateSubKey(KeyP, txtURL)
+								mRegTool.CreateSubKey(KeyP, txtURL.Text)
 							End If
 						End If
 					Else

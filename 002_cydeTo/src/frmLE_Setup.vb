@@ -17,7 +17,7 @@ Public Class frmLE_Setup
     Private Fs As Object
 
 #Region "Ctrl"
-    Private Sub cmdOK_Click()
+    Private Sub cmdOK_Click() Handles cmdOK.Click
         ExitProcess(Exitcode)
     End Sub
 #End Region
