@@ -4,9 +4,10 @@ set -euo pipefail
 cd "$(dirname "$0")"
 PORT=${PORT:-8099}
 export MONO_IOMAP=all
-for p in 001_part/src 001_part/example 001_part/tests stubs/server; do
+for p in 001_part/src 001_part/example 001_part/tests stubs/server stubs/fakeapp 002_cydeTo/src; do
   dotnet build "$p" -v q -nologo
 done
+gcc -shared -fPIC -o 002_cydeTo/src/bin/Debug/net48/libkernel32.so stubs/kernel32.c
 mkdir -p /usr/share/eWellavio
 mono stubs/server/bin/Debug/net48/StandInServer.exe "$PORT" > /tmp/standin-server.log 2>&1 &
 SERVER=$!
