@@ -4,14 +4,28 @@ set -euo pipefail
 cd "$(dirname "$0")"
 PORT=${PORT:-8099}
 export MONO_IOMAP=all
-for p in 001_part/src 001_part/example 001_part/tests stubs/server stubs/fakeapp 002_cydeTo/src; do
+for p in 001_part/src 001_part/example 001_part/tests stubs/server stubs/fakeapp 002_cydeTo/src 002_cydeTo/tests; do
   dotnet build "$p" -v q -nologo
 done
 gcc -shared -fPIC -o 002_cydeTo/src/bin/Debug/net48/libkernel32.so stubs/kernel32.c
+cp 002_cydeTo/src/bin/Debug/net48/libkernel32.so 002_cydeTo/tests/bin/Debug/net48/
 mkdir -p /usr/share/eWellavio
 mono stubs/server/bin/Debug/net48/StandInServer.exe "$PORT" > /tmp/standin-server.log 2>&1 &
 SERVER=$!
-trap 'kill $SERVER 2>/dev/null || true' EXIT
+# The cydeTo tests write settings and journals: they run on a copy of the registry and in a
+# temp folder of their own, and both are put back afterwards.
+SCRATCH=$(mktemp -d)
+mkdir -p /etc/mono/registry ~/.mono/registry
+cp -a /etc/mono/registry "$SCRATCH/machine"; cp -a ~/.mono/registry "$SCRATCH/user"
+restore() {
+  kill $SERVER 2>/dev/null || true
+  rm -rf /etc/mono/registry ~/.mono/registry
+  cp -a "$SCRATCH/machine" /etc/mono/registry; cp -a "$SCRATCH/user" ~/.mono/registry
+  rm -rf "$SCRATCH"
+}
+trap restore EXIT
 sleep 1
 RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
 http_proxy=http://127.0.0.1:$PORT mono "$RUNNER" 001_part/tests/bin/Debug/net48/DataForm.Tests.dll
+mkdir -p "$SCRATCH/tmp"
+PORT=$PORT TMPDIR=$SCRATCH/tmp xvfb-run -a mono "$RUNNER" 002_cydeTo/tests/bin/Debug/net48/cydeTo.Tests.dll -noshadow

@@ -1,0 +1,32 @@
+' Puts the program's globals as Sub Main leaves them, against the stand-in server that test.sh
+' starts (port in PORT), and reads the driver connector's journal.
+Module TestEnv
+    Private Prepared As Boolean
+
+    Sub Prepare()
+        If Prepared Then Exit Sub
+        Prepared = True
+        WELLAVIO_TEMP_PATH = Path.GetTempPath().TrimEnd(Path.DirectorySeparatorChar)
+        WELLAVIO_URL_INIT = "http://" & WELLAVIO_HOST & "/"
+        WELLAVIO_IP_INIT = "http://127.0.0.1/"
+        WellavioProxy = "127.0.0.1:" & If(Environment.GetEnvironmentVariable("PORT"), "8099")
+        GL_DEBUG_STATE = True
+        TheLanguage = "EN"
+        InitMsg()
+        TheInet = Global.cydeTo.My.MyProject.Forms.frmMain.Inet
+    End Sub
+
+    ' The journal lines written since Mark (a count of lines read before).
+    Function Journal(Optional ByVal Mark As Integer = 0) As String()
+        Dim Lines() As String = If(File.Exists(VXDCONNECTORLPLib.Connector.JournalPath), File.ReadAllLines(VXDCONNECTORLPLib.Connector.JournalPath), New String() {})
+        Return Lines.Skip(Mark).Select(Function(l) l.Substring(l.IndexOf(" "c) + 1)).ToArray()
+    End Function
+
+    Function Mark() As Integer
+        Return Journal().Length
+    End Function
+
+    Function Setting(ByVal Name As String) As String
+        Return RegistryHdl.VxdGetSetting("Software\", "cydeTo", Name)
+    End Function
+End Module
