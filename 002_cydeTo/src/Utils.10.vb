@@ -60,6 +60,7 @@ Partial Module Utils
         InitAutoStartMode()
         InitSafelineSignature()
         TheInet = frmMain.Inet
+        SetProxy(TheInet)
 
         For Each Word As String In My.Application.CommandLineArgs
             Select Case Word

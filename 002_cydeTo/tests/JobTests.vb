@@ -149,6 +149,41 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Sub Timer1PutsTheWindowBackInTheTray()
+        Dim Tray As New FrmTray
+        Tray.Show()
+        Tray.Timer1.Enabled = True
+        Tick(Tray, "Timer1_Tick")
+        Assert.False(Tray.Visible)
+        Assert.False(Tray.Timer1.Enabled)
+    End Sub
+
+    <Fact>
+    Sub ServerFilteringTimerChecksTheServerInAutostartMode()
+        Dim Tray As New FrmTray
+        Tray.TheInet = TheInet
+        AUTOSTART_MODE = True
+        gl_ConnectedToEthernet = False
+        Tick(Tray, "TimerServerFiltering_Tick")
+        AUTOSTART_MODE = False
+        Assert.True(gl_ConnectedToEthernet)
+    End Sub
+
+    <Fact>
+    Sub DailyTimerChecksForAnUpdateAfterADay()
+        Dim Tray As New FrmTray
+        RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "Update", "")
+        gl_UserCanUpdate = 1
+        gl_WebMajVersion = 9
+        gl_WebMinVersion = 0
+        File.WriteAllText(Path.Combine(WELLAVIO_TEMP_PATH, "Ntvsrv.msi"), "msi")
+        Tray.TheMinutes = 1440
+        Tick(Tray, "Timer_Day_Tick")
+        Assert.Equal(0, Tray.TheMinutes)
+        Assert.EndsWith("9.0", Setting("Update"))
+    End Sub
+
+    <Fact>
     Sub UpdateSoftwareDownloadsTheNewerVersion()
         File.WriteAllText(Path.Combine(WELLAVIO_TEMP_PATH, "Ntvsrv.msi"), "msi")
         gl_UserCanUpdate = 1
