@@ -68,11 +68,12 @@ Public Class JobTests
         f.txtProxy.Text = "127.0.0.1:1"
         f.txtTimeout.Text = "90"
         f.cmdOK.PerformClick()
+        Dim Proxy As String = WellavioProxy
+        WellavioProxy = Saved
         Assert.Equal("1", Setting("AutoStart"))
         Assert.Equal("127.0.0.1:1", Setting("proxy"))
         Assert.Equal("60000", Setting("IETimeOut"))
-        Assert.Equal("127.0.0.1:1", WellavioProxy)
-        WellavioProxy = Saved
+        Assert.Equal("127.0.0.1:1", Proxy)
     End Sub
 
     <Fact>
