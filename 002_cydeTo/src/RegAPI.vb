@@ -84,12 +84,12 @@ Module RegAPI
                 ValueType = REG_BINARY
                 Dim Text As String = ""
                 For Each b As Byte In CType(Value, Byte())
-                    Text = Text & Chr(b)
+                    Text = Text & ChrW(b)
                 Next
                 Return Text
             Case Else
                 ValueType = REG_SZ
-                Return CStr(Value) & Chr(0)
+                Return CStr(Value) & ChrW(0)
         End Select
     End Function
 
@@ -138,17 +138,17 @@ Module RegAPI
                 Case REG_DWORD
                     Dim Value As Integer = 0
                     For i As Integer = Math.Min(Len(Data), 4) To 1 Step -1
-                        Value = (Value << 8) Or (Asc(Mid(Data, i, 1)) And &HFF)
+                        Value = (Value << 8) Or (AscW(Mid(Data, i, 1)) And &HFF)
                     Next
                     Key.SetValue(lpValueName, Value, RegistryValueKind.DWord)
                 Case REG_BINARY
                     Dim Bytes(Len(Data) - 1) As Byte
                     For i As Integer = 1 To Len(Data)
-                        Bytes(i - 1) = Asc(Mid(Data, i, 1)) And &HFF
+                        Bytes(i - 1) = AscW(Mid(Data, i, 1)) And &HFF
                     Next
                     Key.SetValue(lpValueName, Bytes, RegistryValueKind.Binary)
                 Case Else
-                    Key.SetValue(lpValueName, Data.TrimEnd(Chr(0)), RegistryValueKind.String)
+                    Key.SetValue(lpValueName, Data.TrimEnd(ChrW(0)), RegistryValueKind.String)
             End Select
             Return ERROR_SUCCESS
         Catch ex As Exception

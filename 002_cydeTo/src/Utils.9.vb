@@ -136,9 +136,7 @@ ErrHandler:
     End Function
 
     Public Function LSP_InstallLSP() As Boolean
-        Dim ExeName As String = IIf(Environment.Is64BitOperatingSystem, INTVLPx64_EXE, INTVLP_EXE)
-        Dim Path As String = System.IO.Path.Combine(App_Path(), ExeName)
-        LSP_InstallLSP = DoProcess(Path, ProcessWindowStyle.Hidden, 30000)
+        LSP_InstallLSP = RunHelper(IIf(Environment.Is64BitOperatingSystem, INTVLPx64_EXE, INTVLP_EXE), "")
     End Function
 
     Public Function RemoveLSPComponents() As Boolean

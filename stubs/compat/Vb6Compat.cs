@@ -38,12 +38,9 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
                 form.Show(owner);
         }
 
-        public static string GetItemString(ListControl list, int index)
+        public static string GetItemString(ComboBox list, int index)
         {
-            var box = list as ComboBox;
-            object item = box != null ? (index >= 0 && index < box.Items.Count ? box.Items[index] : null)
-                                      : (list as ListBox).Items[index];
-            return item == null ? "" : list.GetItemText(item);
+            return index >= 0 && index < list.Items.Count ? list.GetItemText(list.Items[index]) : "";
         }
     }
 
@@ -65,7 +62,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
             set { this.value = (value ?? "").Length >= length ? value.Substring(0, length) : value.PadRight(length); }
         }
 
-        public override string ToString() { return value; }
     }
 
     public class ControlArray<T> : Component, ISupportInitialize where T : Control
