@@ -1,6 +1,8 @@
 // Stand-in for the filter's web servers (the cydeTo site, the dictionary host and any other host
 // the code names). It listens on 127.0.0.1 and answers proxy-style requests
 // ("GET http://host/path?query HTTP/1.1"), so every host is served here from the data folder.
+// It stands in for the filter's blocking too: a request that is neither one of the server's own
+// pages nor a file of the data folder gets the block page, which links Addsite.aspx?URL=<the URL>.
 using System;
 using System.IO;
 using System.Linq;
@@ -43,10 +45,9 @@ static class StandInServer
                         host = line.Substring(5).Trim();
                 string target = requestLine.Split(' ')[1];
                 Uri uri = target.StartsWith("/") ? new Uri("http://" + (host ?? "localhost") + target) : new Uri(target);
-                int status = 200;
-                byte[] body = Answer(uri, ref status);
-                Console.WriteLine(status + " " + uri);
-                string head = "HTTP/1.0 " + status + (status == 200 ? " OK" : " Not Found") + "\r\nContent-Type: text/html; charset=utf-8\r\nContent-Length: " + body.Length + "\r\nConnection: close\r\n\r\n";
+                byte[] body = Answer(uri);
+                Console.WriteLine(uri);
+                string head = "HTTP/1.0 200 OK\r\nContent-Type: text/html; charset=utf-8\r\nContent-Length: " + body.Length + "\r\nConnection: close\r\n\r\n";
                 byte[] h = Encoding.ASCII.GetBytes(head);
                 stream.Write(h, 0, h.Length);
                 stream.Write(body, 0, body.Length);
@@ -60,7 +61,7 @@ static class StandInServer
 
     static byte[] Text(string s) { return Encoding.UTF8.GetBytes(s); }
 
-    static byte[] Answer(Uri uri, ref int status)
+    static byte[] Answer(Uri uri)
     {
         var query = HttpUtility.ParseQueryString(uri.Query);
         string page = uri.AbsolutePath.TrimStart('/');
@@ -88,8 +89,8 @@ static class StandInServer
         string file = Path.Combine(dataDir, uri.AbsolutePath.TrimStart('/').Replace('/', Path.DirectorySeparatorChar));
         if (File.Exists(file))
             return File.ReadAllBytes(file);
-        status = 404;
-        return Text("Not found");
+        return Text("<html><body>This page is blocked by the filter. <a href=\"Addsite.aspx?URL=" +
+            HttpUtility.HtmlAttributeEncode(uri.ToString()) + "\">Ask to allow it</a></body></html>");
     }
 
     // users.txt: one user a line, "name|password|UID|TPK|UTY|UAC|SF|SL|VER|UCU".
