@@ -15,6 +15,8 @@ for name in RemoteWellavio.exe intvlp.exe intvlp_x64.exe dwins.exe Setup7.exe ms
 done
 cp "$BIN/RemoteWellavio.exe" "$APP/Apps/"
 cp "$BIN/intvlp.exe" "$BIN/intvlp_x64.exe" "$BIN/dwins.exe" "$APP/"
+# libgdiplus opens App_Path() & "\imglogo-PureNet.bmp" literally (MONO_IOMAP maps managed access only).
+ln -sf "$APP/imglogo-PureNet.bmp" "$APP\imglogo-PureNet.bmp"
 export PATH=$BIN:$PATH MONO_IOMAP=all
 mono "$ROOT/stubs/server/bin/Debug/net48/StandInServer.exe" "$PORT" > "${TMPDIR:-/tmp}/standin-server.log" 2>&1 &
 SERVER=$!
