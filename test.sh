@@ -9,6 +9,11 @@ for p in 001_part/src 001_part/example 001_part/tests stubs/server stubs/fakeapp
 done
 gcc -shared -fPIC -o 002_cydeTo/src/bin/Debug/net48/libkernel32.so stubs/kernel32.c
 cp 002_cydeTo/src/bin/Debug/net48/libkernel32.so 002_cydeTo/tests/bin/Debug/net48/
+TESTAPP=$PWD/002_cydeTo/tests/bin/Debug/net48
+# libgdiplus opens App_Path() & "\imglogo-PureNet.bmp" literally (MONO_IOMAP maps managed access only).
+ln -sf "$TESTAPP/imglogo-PureNet.bmp" "$TESTAPP\imglogo-PureNet.bmp"
+# Remote assistance starts Apps\RemoteWellavio.exe: the stand-in program under that name.
+mkdir -p "$TESTAPP/Apps" && cp stubs/fakeapp/bin/Debug/net48/FakeApp.exe "$TESTAPP/Apps/RemoteWellavio.exe"
 mkdir -p /usr/share/eWellavio
 mono stubs/server/bin/Debug/net48/StandInServer.exe "$PORT" > /tmp/standin-server.log 2>&1 &
 SERVER=$!
@@ -28,4 +33,4 @@ sleep 1
 RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
 http_proxy=http://127.0.0.1:$PORT mono "$RUNNER" 001_part/tests/bin/Debug/net48/DataForm.Tests.dll
 mkdir -p "$SCRATCH/tmp"
-PORT=$PORT TMPDIR=$SCRATCH/tmp xvfb-run -a mono "$RUNNER" 002_cydeTo/tests/bin/Debug/net48/cydeTo.Tests.dll -noshadow
+PORT=$PORT TMPDIR=$SCRATCH/tmp timeout 900 xvfb-run -a mono "$RUNNER" 002_cydeTo/tests/bin/Debug/net48/cydeTo.Tests.dll -noshadow

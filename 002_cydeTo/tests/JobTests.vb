@@ -177,7 +177,6 @@ Public Class JobTests
         gl_UserCanUpdate = 1
         gl_WebMajVersion = 9
         gl_WebMinVersion = 0
-        File.WriteAllText(Path.Combine(WELLAVIO_TEMP_PATH, "Ntvsrv.msi"), "msi")
         Tray.TheMinutes = 1440
         Tick(Tray, "Timer_Day_Tick")
         Assert.Equal(0, Tray.TheMinutes)
@@ -185,14 +184,46 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub UpdateSoftwareDownloadsTheNewerVersion()
-        File.WriteAllText(Path.Combine(WELLAVIO_TEMP_PATH, "Ntvsrv.msi"), "msi")
+    Sub UpdateSoftwareInstallsThePackageItExtracts()
+        Dim Package As String = Path.Combine(WELLAVIO_TEMP_PATH, "Ntvsrv.msi")
+        File.Delete(Package)
+        File.Delete(ProgramsLogPath)
         gl_UserCanUpdate = 1
         gl_WebMajVersion = 9
         gl_WebMinVersion = 9
         Global.cydeTo.My.MyProject.Forms.FrmTray.Inet_Tray.Proxy = ""
-        Assert.True(DoUpdateVersion())
-        Assert.Equal("stand-in update package", File.ReadAllText(Path.Combine(WELLAVIO_TEMP_PATH, "Setup7.exe")).Trim())
+        Tick(New FrmTray, "mnuUpdateApp_Click")
+        Assert.Contains("Setup7.exe /split " & WELLAVIO_TEMP_PATH, ProgramsLog("Setup7.exe"))
+        Assert.True(File.Exists(Package))
         Assert.EndsWith(",9.9", Setting("Update"))
+    End Sub
+
+    <Fact>
+    Sub RemoteAssistanceStartsTheRemoteProgram()
+        File.Delete(ProgramsLogPath)
+        Dim Tray As New FrmTray
+        Tray.mnuRemoteAssistance_Click(Nothing, EventArgs.Empty)
+        Assert.Contains("RemoteWellavio.exe", ProgramsLog("RemoteWellavio.exe"))
+    End Sub
+
+    <Fact>
+    Sub KeySetupShowsTheVolumeCode()
+        Dim f As New frmLE_Setup
+        f.Show()
+        Assert.True(IsNumeric(f.lblVolume.Text))
+        Assert.False(f.cmdOK.Enabled)
+        ' Disposing the form ends the process (ExitProcess), as the key setup does.
+        f.Hide()
+        GC.SuppressFinalize(f)
+    End Sub
+
+    <Fact>
+    Sub CheckBlockedAddressesListsTheDriversFile()
+        Dim Lines() As String = {"198.51.100.7", "blocked.example"}
+        File.WriteAllLines(Path.Combine(WELLAVIO_TEMP_PATH, "ba.dat"), Lines)
+        Dim f As New frmDoCube
+        f.Show()
+        Assert.Equal(Lines, f.ListBox1.Items.Cast(Of String)().ToArray())
+        f.Dispose()
     End Sub
 End Class

@@ -29,4 +29,17 @@ Module TestEnv
     Function Setting(ByVal Name As String) As String
         Return RegistryHdl.VxdGetSetting("Software\", "cydeTo", Name)
     End Function
+
+    Function ProgramsLogPath() As String
+        Return Path.Combine(Path.GetTempPath(), "programs.log")
+    End Function
+
+    ' programs.log of the stand-in programs, once it holds Text (at most 10 s later).
+    Function ProgramsLog(ByVal Text As String) As String
+        For i As Integer = 1 To 100
+            If File.Exists(ProgramsLogPath) AndAlso File.ReadAllText(ProgramsLogPath).Contains(Text) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return If(File.Exists(ProgramsLogPath), File.ReadAllText(ProgramsLogPath), "")
+    End Function
 End Module
