@@ -104,6 +104,10 @@ internal class DirtyWords
         {
             ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
+            if (sr != null)
+                sr.Close();
+            if (resp != null)
+                resp.Close();
             if (haveMutex)
                 permissionToGetDictionary.ReleaseMutex();
         }
@@ -265,9 +269,8 @@ internal class DirtyWords
             modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, @"\<iframe[^\<\>]*\>",
                     "", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 
-            // [^'] matches exactly one character, so only a data URI one character long is emptied
-            // here.
-            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, @"\.src='data:image[^']'",
+            // Empties an inline data image assigned to .src in a script.
+            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, @"\.src='data:image[^']*'",
                     ".src=''", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 
             //don't absorb attribute >, ', ", @, #, ( , ).
@@ -361,13 +364,10 @@ internal class DirtyWords
                             startOfBadWord = false;
                             break;
                         }
+                    // Every word of the group that starts at position i is marked, so a longer
+                    // word is not hidden by a shorter one that begins it.
                     if (startOfBadWord)
-                    {
                         foundWord[hebrewWord] = true;
-                        // Stops at the first word in this group that matches at position i; the
-                        // other words in the group can still be marked at later positions.
-                        break;
-                    }
                 }
             }
 

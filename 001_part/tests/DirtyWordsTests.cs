@@ -1,5 +1,6 @@
-// The dictionary ("badword", "חזיר", "bad phrase") comes from the stand-in server's words.txt,
-// reached through http_proxy, as test.sh runs it.
+// The dictionary ("bad phrase", "badword", "חזיר") comes from the stand-in server's words.txt,
+// reached through http_proxy, as test.sh runs it. "bad phrase" comes first, and its first word
+// begins "badword".
 using System.Linq;
 using Xunit;
 
@@ -10,7 +11,7 @@ public class DirtyWordsTests
     [Fact]
     public void DictionaryIsDownloadedAndUrlEncoded()
     {
-        Assert.Equal(new[] { "badword", "חזיר", "bad phrase" }, DirtyWords.BadWordsUTF16());
+        Assert.Equal(new[] { "bad phrase", "badword", "חזיר" }, DirtyWords.BadWordsUTF16());
         Assert.Contains("bad+phrase", DirtyWords.BadWordsListUTF16UrlEncoded());
         Assert.Contains("%d7%97%d7%96%d7%99%d7%a8", DirtyWords.BadWordsListUTF16UrlEncoded());
     }
@@ -71,5 +72,6 @@ public class DirtyWordsTests
     {
         string html = "<img src=\"a.png\"><iframe src=x></iframe><div style=\"background:url(b.GIF)\"></div><a href='c.jpeg'>";
         Assert.Equal("</iframe><div style=\"background:url(b.not)\"></div><a href='c.not'>", DirtyWords.CleanHtmlWipeOutPictures(html));
+        Assert.Equal("<script>i.src='';</script>", DirtyWords.CleanHtmlWipeOutPictures("<script>i.src='data:image/png;base64,iVBORw0KGgo=';</script>"));
     }
 }
