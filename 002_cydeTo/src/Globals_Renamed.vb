@@ -15,25 +15,25 @@ Module Globals_Renamed
         ''' dwSize must hold the size of the structure before ProcessFirst is called, or the call
         ''' fails.
         ''' </summary>
-        Dim dwSize As Long
-        Dim cntUsage As Long
-        Dim th32ProcessID As Long
-        Dim th32DefaultHeapID As Long
-        Dim th32ModuleID As Long
-        Dim cntThreads As Long
-        Dim th32ParentProcessID As Long
-        Dim pcPriClassBase As Long
-        Dim dwFlags As Long
-        Dim szExeFile As String
+        Dim dwSize As Integer
+        Dim cntUsage As Integer
+        Dim th32ProcessID As Integer
+        Dim th32DefaultHeapID As IntPtr
+        Dim th32ModuleID As Integer
+        Dim cntThreads As Integer
+        Dim th32ParentProcessID As Integer
+        Dim pcPriClassBase As Integer
+        Dim dwFlags As Integer
+        <VBFixedString(MAX_PATH), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=MAX_PATH)> Dim szExeFile As String
     End Structure
 
     ''' <summary>
     ''' Returns a snapshot handle. Walk it by calling ProcessFirst once, then ProcessNext until it
     ''' returns 0.
     ''' </summary>
-    Declare Function CreateToolhelp32Snapshot Lib "kernel32" (ByVal lFlags As Long, ByVal lProcessID As Long) As Long
-    Declare Function ProcessFirst Lib "kernel32" Alias "Process32First" (ByVal hSnapShot As Long, ByVal uProcess As Globals_Renamed.PROCESSENTRY32) As Long
-    Declare Function ProcessNext Lib "kernel32" Alias "Process32Next" (ByVal hSnapShot As Long, ByVal uProcess As Globals_Renamed.PROCESSENTRY32) As Long
+    Declare Function CreateToolhelp32Snapshot Lib "kernel32" (ByVal lFlags As Integer, ByVal lProcessID As Integer) As IntPtr
+    Declare Function ProcessFirst Lib "kernel32" Alias "Process32First" (ByVal hSnapShot As IntPtr, ByRef uProcess As Globals_Renamed.PROCESSENTRY32) As Integer
+    Declare Function ProcessNext Lib "kernel32" Alias "Process32Next" (ByVal hSnapShot As IntPtr, ByRef uProcess As Globals_Renamed.PROCESSENTRY32) As Integer
     ''' <summary>
     ''' Passed as lFlags so the snapshot holds only processes; the process ID argument is ignored
     ''' with this flag.
@@ -46,13 +46,13 @@ Module Globals_Renamed
     ' current process
     '------------------------------------------------------------------------------------------
     Public Structure LUID
-        Dim LowPart As Long
-        Dim HighPart As Long
+        Dim LowPart As Integer
+        Dim HighPart As Integer
     End Structure
 
     Public Structure LUID_AND_ATTRIBUTES
         Dim pLuid As Globals_Renamed.LUID
-        Dim Attributes As Long
+        Dim Attributes As Integer
     End Structure
 
     Public Structure TOKEN_PRIVILEGES
@@ -60,24 +60,24 @@ Module Globals_Renamed
         ''' This must equal the number of entries in Privileges. The native structure declares its
         ''' array with ANYSIZE_ARRAY (1) entry and extends it past the end.
         ''' </summary>
-        Dim PrivilegeCount As Long
-        Dim Privileges() As Globals_Renamed.LUID_AND_ATTRIBUTES
+        Dim PrivilegeCount As Integer
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=ANYSIZE_ARRAY)> Dim Privileges() As Globals_Renamed.LUID_AND_ATTRIBUTES
     End Structure
 
-    Declare Function GetCurrentProcess Lib "kernel32" () As Long
+    Declare Function GetCurrentProcess Lib "kernel32" () As IntPtr
 
-    Declare Function OpenProcessToken Lib "advapi32" (ByVal ProcessHandle As Long, ByVal DesiredAccess As Long, ByVal TokenHandle As Long) As Long
+    Declare Function OpenProcessToken Lib "advapi32" (ByVal ProcessHandle As IntPtr, ByVal DesiredAccess As Integer, ByRef TokenHandle As IntPtr) As Integer
 
     ''' <summary>
     ''' Passing Nothing as lpSystemName looks the privilege up on the local machine.
     ''' </summary>
-    Declare Function LookupPrivilegeValue Lib "advapi32" Alias "LookupPrivilegeValueA" (ByVal lpSystemName As String, ByVal lpName As String, lpLuid As Globals_Renamed.LUID) As Long
+    Declare Function LookupPrivilegeValue Lib "advapi32" Alias "LookupPrivilegeValueA" (ByVal lpSystemName As String, ByVal lpName As String, ByRef lpLuid As Globals_Renamed.LUID) As Integer
 
     ''' <summary>
     ''' A nonzero return does not mean every privilege was granted; Windows reports a partial grant
     ''' through the last error code.
     ''' </summary>
-    Declare Function AdjustTokenPrivileges Lib "advapi32" (ByVal TokenHandle As Long, ByVal DisableAllPrivileges As Long, NewState As Globals_Renamed.TOKEN_PRIVILEGES, ByVal BufferLength As Long, PreviousState As Globals_Renamed.TOKEN_PRIVILEGES, ReturnLength As Long) As Long
+    Declare Function AdjustTokenPrivileges Lib "advapi32" (ByVal TokenHandle As IntPtr, ByVal DisableAllPrivileges As Integer, ByRef NewState As Globals_Renamed.TOKEN_PRIVILEGES, ByVal BufferLength As Integer, ByRef PreviousState As Globals_Renamed.TOKEN_PRIVILEGES, ByRef ReturnLength As Integer) As Integer
 
     ''' <summary>
     ''' There are two GetLocaleInfo declarations. Overload resolution picks this one for Long
@@ -92,7 +92,7 @@ Module Globals_Renamed
     ''' Shutting down or restarting needs the shutdown privilege enabled in the process token first,
     ''' through the token calls above.
     ''' </summary>
-    Declare Function ExitWindowsEx Lib "user32" (ByVal dwOptions As Long, ByVal dwReserved As Long) As Long
+    Declare Function ExitWindowsEx Lib "user32" (ByVal dwOptions As Integer, ByVal dwReserved As Integer) As Integer
 
 
     '* Global variables
@@ -290,9 +290,9 @@ Module Globals_Renamed
 
     Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As String, ByRef Source As String, ByVal Length As Integer)
 
-    Declare Function GetFileVersionInfo Lib "version.dll" Alias "GetFileVersionInfoA" (ByVal lptstrFilename As String, ByVal dwHandle As Integer, ByVal dwLen As Integer, ByRef lpData As Object) As Integer
+    Declare Function GetFileVersionInfo Lib "version.dll" Alias "GetFileVersionInfoA" (ByVal lptstrFilename As String, ByVal dwHandle As Integer, ByVal dwLen As Integer, ByRef lpData As Byte) As Integer
     Declare Function GetFileVersionInfoSize Lib "version.dll" Alias "GetFileVersionInfoSizeA" (ByVal lptstrFilename As String, ByRef lpdwHandle As Integer) As Integer
-    Declare Function VerQueryValue Lib "version.dll" Alias "VerQueryValueA" (ByRef pBlock As String, ByVal lpSubBlock As String, ByRef lplpBuffer As Integer, ByRef puLen As Integer) As Integer
+    Declare Function VerQueryValue Lib "version.dll" Alias "VerQueryValueA" (ByRef pBlock As Byte, ByVal lpSubBlock As String, ByRef lplpBuffer As IntPtr, ByRef puLen As Integer) As Integer
 
 
     Declare Function GetVersionEx Lib "kernel32" Alias "GetVersionExA" (ByRef lpVersionInformation As Globals_Renamed.OSVERSIONINFO) As Integer
@@ -342,15 +342,15 @@ Module Globals_Renamed
     'the STANDARD Beep API refires the beep if called twice in a short time whereas THIS beep really beeps late:
     Declare Function Beep_Renamed Lib "kernel32" Alias "Beep" (ByVal dwFreq As Integer, ByVal dwDuration As Integer) As Integer
 
-    Public Declare Sub MoveMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal dest As Object, ByVal Source As Long, ByVal Length As Long)
+    Public Declare Sub MoveMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef dest As Globals_Renamed.VS_FIXEDFILEINFO, ByVal Source As IntPtr, ByVal Length As IntPtr)
     Public Declare Function lstrcpy Lib "kernel32" Alias "lstrcpyA" (ByVal lpString As String, ByVal lpString2 As Long) As Long
 
-    Public Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
+    Public Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
     ''' <summary>
     ''' The same string gives the same message ID in every process of the session, so sender and
     ''' receiver agree on it. A return of 0 means failure.
     ''' </summary>
-    Public Declare Function RegisterWindowMessage Lib "user32" Alias "RegisterWindowMessageA" (ByVal lpString As String) As Long
+    Public Declare Function RegisterWindowMessage Lib "user32" Alias "RegisterWindowMessageA" (ByVal lpString As String) As Integer
 
     Public Declare Function GetUserDefaultLangID Lib "kernel32" () As Short
 
@@ -400,7 +400,7 @@ Module Globals_Renamed
     Public Declare Function GetWsChanges Lib "PSAPI.DLL" (ByVal hProcess As Long, ByVal lpWatchInfo As Globals_Renamed.PSAPI_WS_WATCH_INFORMATION, ByVal cb As Long) As Long
     Public Declare Function InitializeProcessForWsWatch Lib "PSAPI.DLL" (ByVal hProcess As Long) As Long
     Public Declare Function QueryWorkingSet Lib "PSAPI.DLL" (ByVal hProcess As Long, ByVal pv As Long, ByVal cb As Long) As Long
-    Public Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Long, ByVal bInheritHandle As Long, ByVal dwProcessId As Long) As Long
+    Public Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As IntPtr
 
     ''' <summary>
     ''' Rights are single bits combined with Or. Reading another process's module names needs

@@ -447,7 +447,7 @@ ErrHandler:
         Dim buffer() As Byte
         Dim resource As Integer
         Dim size As Integer
-        Dim file_info_ptr As Integer
+        Dim file_info_ptr As IntPtr
         Dim version_info_size As Integer
         Dim file_info As VS_FIXEDFILEINFO
 
@@ -472,12 +472,17 @@ ErrHandler:
             Exit Function
         End If
 
-        ' Get the fixed file information.
+        ' Get the fixed file information. The buffer stays pinned until it is copied out, as
+        ' file_info_ptr points into it.
+        Dim pin As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(buffer, System.Runtime.InteropServices.GCHandleType.Pinned)
         If 0 = VerQueryValue(buffer(1), "\", _
             file_info_ptr, size) Then
+            pin.Free()
             ErrHnd("Utils-VersionInformation Error getting fixed file version information")
             Exit Function
         End If
+        MoveMemory(file_info, file_info_ptr, New IntPtr(Len(file_info)))
+        pin.Free()
 
         ' Get the main version information
         VersionInformation.StructureVersion = VB6.Format(file_info.dwStrucVersion)
