@@ -16,17 +16,21 @@ Module MD5
     End Function
 
 
-    Public Function psEncrypt(ByVal sInputVal As String) As String
+    Public Function psEncrypt(ByVal sInputVal As String, ByVal sKey As String) As String
         Dim byClrText As Byte()
+        Dim byCipher As Byte()
         Dim tDESCryptoSP As New TripleDESCryptoServiceProvider
         Dim MD5CryptoSP As New MD5CryptoServiceProvider
-        Dim sKey As Char
+        Dim msCipher As New System.IO.MemoryStream
         Try
             byClrText = Encoding.ASCII.GetBytes(sInputVal)
 
             tDESCryptoSP.Key = MD5CryptoSP.ComputeHash(Encoding.ASCII.GetBytes(sKey))
-            sInputVal = Convert.ToBase64String( _
-                tDESCryptoSP.CreateEncryptor().TransformFinalBlock(byClrText, 0, byClrText.Length))
+            ' The random IV goes first, so the cipher text can be decrypted with the key alone.
+            msCipher.Write(tDESCryptoSP.IV, 0, tDESCryptoSP.IV.Length)
+            byCipher = tDESCryptoSP.CreateEncryptor().TransformFinalBlock(byClrText, 0, byClrText.Length)
+            msCipher.Write(byCipher, 0, byCipher.Length)
+            sInputVal = Convert.ToBase64String(msCipher.ToArray())
             Return sInputVal
         Catch exCrypto As CryptographicException
             Throw exCrypto

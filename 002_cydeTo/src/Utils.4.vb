@@ -453,7 +453,8 @@ ErrorHandler:
             DecryptText = 1
 
         Catch ex As Exception
-
+            ErrHnd("Utils-DecryptText " & Err.Description)
+            DecryptText = -1
         End Try
 
     End Function

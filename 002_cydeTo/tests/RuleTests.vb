@@ -33,7 +33,17 @@ Public Class RuleTests
         Assert.Equal("www.site.example", QuickDecrypt(QuickEncrypt("www.site.example", "x")))
         Assert.Equal("ERROR", QuickDecrypt(""))
         Assert.Equal("ERROR", QuickDecrypt("0000000000000000"))
+        Assert.Equal("ERROR", QuickDecrypt(Left(Cipher, 30)))
         Assert.Equal("ERROR", QuickEncrypt("", ""))
+    End Sub
+
+    <Fact>
+    Sub PsEncryptGivesTheIVThenTheCipherOfTheKey()
+        Dim Data() As Byte = Convert.FromBase64String(psEncrypt("plain text", "a key"))
+        Dim Des As New System.Security.Cryptography.TripleDESCryptoServiceProvider
+        Des.Key = New System.Security.Cryptography.MD5CryptoServiceProvider().ComputeHash(System.Text.Encoding.ASCII.GetBytes("a key"))
+        Des.IV = Data.Take(8).ToArray()
+        Assert.Equal("plain text", System.Text.Encoding.ASCII.GetString(Des.CreateDecryptor().TransformFinalBlock(Data, 8, Data.Length - 8)))
     End Sub
 
     <Fact>
