@@ -36,6 +36,7 @@ Partial Module Utils
 			If fs.FileExists(FilePath) Then
 				rdr = New System.IO.StreamReader(FilePath)
 				TheFile = rdr.ReadToEnd
+				rdr.Close()
 			Else
 				MsgBox("קובץ כתובות חסומות לא נמצא")
 				Return True
@@ -61,8 +62,8 @@ Partial Module Utils
 			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/sendusing") = 2
 			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/smtpserver") = "smtp.gmail.com"
 			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/smtpauthenticate") = 1
-			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/sendusername") = "reports@mail.example"
-			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/sendpassword") = "<SMTP_PASSWORD>"
+			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/sendusername") = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "SmtpUser")
+			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/sendpassword") = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "SmtpPassword")
 			' Port 465 expects SSL from the start of the connection, so it pairs with smtpusessl
 			' True.
 			oMsg.Configuration.Fields.Item("http://schemas.microsoft.com/cdo/configuration/smtpserverport") = 465
@@ -72,11 +73,12 @@ Partial Module Utils
 			oMsg.Configuration.Fields.Update()
 			If oMsg.Send = 0 Then
 				MsgBox("הדיווח נשלח בהצלחה")
+				SendBlockedAddresses = True
 			Else
 				MsgBox("הדיווח לא נשלח")
 			End If
 
-			oShell.Quit()
+			oShell = Nothing
 
 
 		Catch ex As Exception

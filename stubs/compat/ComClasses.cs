@@ -115,8 +115,6 @@ namespace IWshRuntimeLibrary
                 throw new ArgumentException("Unable to open registry key " + name);
             return value;
         }
-
-        public void Quit() { }
     }
 }
 
