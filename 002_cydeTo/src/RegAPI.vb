@@ -24,6 +24,7 @@ Module RegAPI
     Public Const KEY_QUERY_VALUE As Integer = &H1
     Public Const KEY_SET_VALUE As Integer = &H2
     Public Const KEY_CREATE_SUB_KEY As Integer = &H4
+    Public Const KEY_ENUMERATE_SUB_KEYS As Integer = &H8
 
     Public Structure SECURITY_ATTRIBUTES
         Dim nLength As Integer

@@ -101,9 +101,9 @@ L1:
         If RegAPI.RegDeleteKey(tempHKEY, Key) = ERROR_SUCCESS Then
             DeleteKey = True
         Else
-            Call RegAPI.RegCloseKey(tempHKEY)
             DeleteKey = False
         End If
+        Call RegAPI.RegCloseKey(tempHKEY)
 
 L0:
         Exit Function
@@ -186,6 +186,7 @@ L1:
         Dim ftLastWriteTime As RegAPI.FILETIME
         Dim tempKey As Integer
         Dim TempValue As String
+        Dim ParentPath As String = mRegistryPath
 
         KeyIndex = 0
         SubKeyIndex = 0
@@ -193,7 +194,7 @@ L1:
         GetAKey = ""
 
         ' Opens without creating, so a missing path returns "" and makes no registry change.
-        retVal = RegAPI.RegOpenKeyEx(mhKey, mRegistryPath, 0, 63, tempKey)
+        retVal = RegAPI.RegOpenKeyEx(mhKey, mRegistryPath, 0, KEY_ENUMERATE_SUB_KEYS, tempKey)
 
         While retVal = ERROR_SUCCESS 
 			Buf = New String(Chr(0), 2000)
@@ -204,10 +205,14 @@ L1:
 			
 			If retVal = ERROR_SUCCESS Then 
                 TempValue = Left(Buf, BufSize) & " " & Left(ClassBuf, ClassBufSize)
-                ' A match steps KeyIndex past the next subkey as well.
+                ' DisplayName is read from the subkey itself; a match steps KeyIndex past the next
+                ' subkey as well.
+                mRegistryPath = ParentPath & "\" & Left(Buf, BufSize)
                 If StrComp(GetValueData("DisplayName", ""), Subkey, CompareMethod.Text) = 0 Then
+                    GetAKey = TempValue
                     KeyIndex = KeyIndex + 1
                 End If
+                mRegistryPath = ParentPath
 
                 KeyIndex = KeyIndex + 1
             End If 
@@ -266,8 +271,9 @@ L1:
 				' its data.
 				ReDim Preserve SubKeysList(2, UBound(SubKeysList, 2) + 1)
 				SubKeysList(1, UBound(SubKeysList, 2)) = Left( KeyName, KeyNameSize)
-				' KeyDataSize counts the terminating null, so one character is dropped.
-				SubKeysList(2, UBound(SubKeysList, 2)) = Left(KeyData, KeyDataSize - 1)
+				' KeyDataSize counts the terminating null, so one character is dropped; zero-length
+				' data gives "".
+				SubKeysList(2, UBound(SubKeysList, 2)) = Left(KeyData, Math.Max(KeyDataSize - 1, 0))
 
 			End If 
 			KeyIndex = KeyIndex + 1
@@ -358,7 +364,7 @@ L1:
         lDataSize = Len(sData)
 
         ' Open the key.
-        Call RegAPI.RegOpenKeyEx(mhKey, mRegistryPath, 0, 63, hwndKey)
+        Call RegAPI.RegOpenKeyEx(mhKey, mRegistryPath, 0, KEY_QUERY_VALUE, hwndKey)
 
         ' Get the key's default string value.
         lResult = RegAPI.RegQueryValueEx(hwndKey, Subkey, 0, 0, sData, lDataSize)

@@ -67,8 +67,19 @@ Public Class RuleTests
         Dim Values(,) As String = Nothing
         Assert.True(Reg.GetAllSubKeys(Values))
         Assert.Equal(2, UBound(Values, 2))
+        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\cydeTo\Tests", "Empty", New Byte() {}, Microsoft.Win32.RegistryValueKind.Binary)
+        Assert.True(Reg.GetAllSubKeys(Values))
+        Assert.Equal(3, UBound(Values, 2))
         Assert.True(Reg.DeleteSubKey("Text"))
         Assert.False(Reg.DeleteSubKey("Text"))
+        Reg.RegistryPath = "Software\cydeTo\Tests\Product"
+        Assert.True(Reg.SetValueData("DisplayName", "A Product"))
+        Reg.RegistryPath = "Software\cydeTo\Tests"
+        Assert.Equal("product", LCase(Trim(Reg.GetAKey("A Product"))))
+        Reg.RegistryPath = "Software\cydeTo\Tests\Product"
+        Assert.True(Reg.DeleteSubKey("DisplayName"))
+        Reg.RegistryPath = "Software\cydeTo\Tests"
+        Assert.True(Reg.DeleteKey("Product"))
         Reg.RegistryPath = "Software\cydeTo"
         Assert.True(Reg.DeleteKey("Tests"))
     End Sub
