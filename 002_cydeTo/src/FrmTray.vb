@@ -102,7 +102,7 @@ Friend Class FrmTray
     Private Sub FrmTray_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         WriteToLog("Try to prevent the form from closing " & e.CloseReason)
 
-        If JustLoaded Then
+        If JustLoaded And e.CloseReason <> CloseReason.WindowsShutDown Then
             Me.Visible = True
             e.Cancel = True
         Else
@@ -125,6 +125,7 @@ Friend Class FrmTray
 
         Catch eDoCube As Exception
 
+            ErrHnd("FrmTray-mnuDoCube " & Err.Description)
         End Try
 
     End Sub
@@ -159,7 +160,7 @@ Friend Class FrmTray
             Me.Refresh()
 
             System_Directory = Constants_Renamed.System_Directory
-            If Not Fs.FileExists(System_Directory & "\drivers\" & PASSTHRU_DRIVER) And Fs.FileExists(System_Directory & "\drivers\" & ALTERNATE_PASSTHRU_DRIVER) Then
+            If Not Fs.FileExists(System_Directory & "\drivers\" & PASSTHRU_DRIVER) And Not Fs.FileExists(System_Directory & "\drivers\" & ALTERNATE_PASSTHRU_DRIVER) Then
                 Resize_Renamed(1)
                 lblMessage.Text = lblMessage.Text & "PT-101 failed" & vbNewLine
             Else
@@ -178,7 +179,8 @@ Friend Class FrmTray
             Else
                 lblMessage.Text = "S3-102 OK" & vbNewLine
             End If
-            If Not Fs.FileExists(System_Directory & "\" & PASSTHRU_DRIVER) And Fs.FileExists(System_Directory & "\" & ALTERNATE_PASSTHRU_DRIVER) Then
+            System_Directory = Constants_Renamed.System_Directory
+            If Not Fs.FileExists(System_Directory & "\" & PASSTHRU_DRIVER) And Not Fs.FileExists(System_Directory & "\" & ALTERNATE_PASSTHRU_DRIVER) Then
                 Resize_Renamed(1)
                 lblMessage.Text = lblMessage.Text & "PT-103 failed" & vbNewLine
             Else
@@ -1028,7 +1030,7 @@ ErrHandler:
             Else
 
                 CheckServerFilteringMode = False
-                gl_ConnectedToEthernet = True
+                gl_ConnectedToEthernet = False
                 Exit Function
             End If
         End If
@@ -1103,7 +1105,8 @@ ErrHandler:
 
                 End If
             End If
-            gl_blockedHours_Now = DateAdd("n", 1, gl_blockedHours_Now)
+            ' While allow-all is active, gl_blockedHours_Now keeps the time it began.
+            If gl_BlockedHours <> "BLOCK_ALLOW_ALL_ACTIVE" Then gl_blockedHours_Now = DateAdd("n", 1, gl_blockedHours_Now)
             WriteToLog("In TimerBlockedHours_Timer")
 
             gl_blockedHours_DayOfWeek = Weekday(gl_blockedHours_Now)
@@ -1307,7 +1310,7 @@ ErrHandler:
 
             End Select
 
-            If SERVER_FILTERING_MODE AndAlso (SERVER_FILTERING_MODE Or AUTOSTART_MODE) Then
+            If SERVER_FILTERING_MODE Or AUTOSTART_MODE Then
                 TimerServerFiltering.Interval = 7000
                 TimerServerFiltering.Enabled = True
             End If

@@ -78,7 +78,7 @@ Const MODULE_ As String = "UTILS-"
         Try
 
             FrmTray.Hide()
-            FrmTray.Icon = hIcon
+            FrmTray.NotifyIcon.Icon = hIcon
             FrmTray.NotifyIcon.Text = sTTText
             FrmTray.NotifyIcon.Visible = True
 

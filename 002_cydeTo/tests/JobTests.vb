@@ -100,6 +100,18 @@ Public Class JobTests
         gl_blockedHours_Now = #12/14/2026 9:59:00 AM#
         Tick(Tray, "TimerBlockedHours_Tick")
         Assert.Equal(New String() {"Action 130 0 0 0 0 0 0", "Action 113 0 0 0 0 0 0"}, Journal(m))
+
+        ' Allow-all keeps the time it began, and blocks again once it is over a day old.
+        gl_BlockedHours = "BLOCK_ALLOW_ALL_ACTIVE"
+        Dim Since As Date = Now.AddHours(-2)
+        gl_blockedHours_Now = Since
+        Tick(Tray, "TimerBlockedHours_Tick")
+        Assert.Equal(Since, gl_blockedHours_Now)
+        gl_blockedHours_Now = Since.AddDays(-1)
+        m = Mark()
+        Tick(Tray, "TimerBlockedHours_Tick")
+        Assert.Equal("Action 113 0 0 0 0 0 0", Journal(m)(0))
+        Assert.Equal("", gl_BlockedHours)
     End Sub
 
     <Fact>
@@ -136,6 +148,25 @@ Public Class JobTests
         Tray.mnuDiagnostics_Click(Nothing, EventArgs.Empty)
         Assert.Contains("DNS Resolution OK", Tray.lblMessage.Text)
         Assert.EndsWith(Msg(24), Tray.lblMessage.Text)
+
+        ' The driver check on Windows 2000/XP (no driver in the system folder) and on 98/ME (there).
+        Dim Major As Integer = OS.dwMajorVersion
+        Dim SysDir As String = Constants_Renamed.System_Directory
+        Constants_Renamed.System_Directory = Path.Combine(WELLAVIO_TEMP_PATH, "system32")
+        Directory.CreateDirectory(Constants_Renamed.System_Directory)
+        PASSTHRU_DRIVER = PASSTHRU_DRIVER_2K_XP
+        ALTERNATE_PASSTHRU_DRIVER = ALTERNATE_PASSTHRU_DRIVER_2K_XP
+        OS.dwMajorVersion = 5
+        Tray.mnuDiagnostics_Click(Nothing, EventArgs.Empty)
+        Dim Xp As String = Tray.lblMessage.Text
+        PASSTHRU_DRIVER = PASSTHRU_DRIVER_9X_ME
+        File.WriteAllText(Path.Combine(Constants_Renamed.System_Directory, PASSTHRU_DRIVER), "")
+        OS.dwMajorVersion = 4
+        Tray.mnuDiagnostics_Click(Nothing, EventArgs.Empty)
+        OS.dwMajorVersion = Major
+        Constants_Renamed.System_Directory = SysDir
+        Assert.Contains("PT-101 failed", Xp)
+        Assert.Contains("PT-103 OK", Tray.lblMessage.Text)
         Tray.lblMessage.Text = ""
         Tray.mnuVersion_Click(Nothing, EventArgs.Empty)
         Assert.Contains("A3.20.0", Tray.lblMessage.Text)
@@ -153,10 +184,20 @@ Public Class JobTests
     Sub Timer1PutsTheWindowBackInTheTray()
         Dim Tray As New FrmTray
         Tray.Show()
+        ' Just after loading, the window refuses to close, but not when Windows shuts down.
+        Dim Closing As MethodInfo = GetType(FrmTray).GetMethod("FrmTray_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim UserClose As New FormClosingEventArgs(CloseReason.UserClosing, False)
+        Dim ShutDown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+        Closing.Invoke(Tray, New Object() {Nothing, UserClose})
+        Closing.Invoke(Tray, New Object() {Nothing, ShutDown})
+        Assert.True(UserClose.Cancel)
+        Assert.False(ShutDown.Cancel)
+        Global.cydeTo.My.MyProject.Forms.FrmTray.NotifyIcon.Icon = Nothing
         Tray.Timer1.Enabled = True
         Tick(Tray, "Timer1_Tick")
         Assert.False(Tray.Visible)
         Assert.False(Tray.Timer1.Enabled)
+        Assert.NotNull(Global.cydeTo.My.MyProject.Forms.FrmTray.NotifyIcon.Icon)
     End Sub
 
     <Fact>
