@@ -306,6 +306,7 @@ ExitHere:
 ErrHandler:
         LastError = Err.Description
         ErrHnd("UTILS-CheckIfBlocked" & LastError)
+        End_Wait()
         Resume ExitHere
     End Function
 
@@ -361,15 +362,13 @@ ErrHandler:
 				strArgs = " /split " & QUOTE_ & WELLAVIO_TEMP_PATH & QUOTE_
                 ErrHnd("Executing " & strFileSetup & " /split " & QUOTE_ & WELLAVIO_TEMP_PATH & QUOTE_)
 
-                Dim lngExitCode As Integer
-                lngExitCode = DoProcess("", ProcessWindowStyle.Hidden, 120000, strCmd, strArgs)
+                ExtractFiles = DoProcess("", ProcessWindowStyle.Hidden, 120000, strCmd, strArgs)
             Else
                 ErrHnd("Utils-ReinstallDriver " & strFileSetup & " does not exist")
             End If
 
             'UPGRADE_NOTE: Object objFSO may not be destroyed until it is garbage collected.
             objFSO = Nothing
-			ExtractFiles = True
 			
 		Catch 
             ExtractFiles = False

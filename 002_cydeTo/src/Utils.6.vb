@@ -30,10 +30,11 @@ Partial Module Utils
             End If
 
             'Run product quietly
-            sOneLineCmd = "msiexec.exe /x " & QUOTE_
+            strCmd = "msiexec.exe"
             ' This builds an uninstall-by-product-code command that writes a verbose log to
             ' wellavio.txt.
-            sOneLineCmd = sOneLineCmd & GetProductCode("NtvSrv") & QUOTE_ & " /quiet /l* " & QUOTE_ & MakeTempPath() & "\wellavio.txt" & QUOTE_
+            strArgs = " /x " & QUOTE_ & GetProductCode("NtvSrv") & QUOTE_ & " /quiet /l* " & QUOTE_ & MakeTempPath() & "\wellavio.txt" & QUOTE_
+            sOneLineCmd = strCmd & strArgs
             WriteToLog("UTILS-InstallviaMSI - (2) " & sOneLineCmd, False)
             RetVal = DoProcess("", System.Diagnostics.ProcessWindowStyle.Hidden, 200000, strCmd, strArgs)
 
@@ -225,6 +226,7 @@ DisplayER:
         Loop
 
 L0:
+		If Not oStream Is Nothing Then oStream.Close()
 		Exit Sub
 DisplayER:
 		LastError = Err.Description

@@ -126,7 +126,10 @@ ErrHandler:
     End Function
 
     Public Function LSP_InstallService() As Boolean
-        LSP_InstallService = ExtractFiles() AndAlso InstallviaMSI()
+        ' InstallviaMSI also takes a package already in the system folder, so it runs whether or
+        ' not the setup could be extracted.
+        ExtractFiles()
+        LSP_InstallService = InstallviaMSI()
     End Function
 
     Public Function LSP_IsLSPInstalled() As Boolean

@@ -244,9 +244,9 @@ Const MODULE_ As String = "UTILS-"
                     End If
                 ElseIf Left(sSite, 5) = "PORT:" Then
                     If Not oVxD Is Nothing And Len(sSite) > 5 Then
-                        ' CShort fails on a non-numeric port or one above 32767, which sends Init
-                        ' to Err_Handler and skips the remaining steps.
-                        oVxD.Action(107, 0, 0, 0, 0, CShort(Right(sSite, Len(sSite) - 5)), 255)
+                        ' CInt fails on a non-numeric port, which sends Init to Err_Handler and
+                        ' skips the remaining steps.
+                        oVxD.Action(107, 0, 0, 0, 0, CInt(Right(sSite, Len(sSite) - 5)), 255)
                     End If
                 Else
                     WriteToLog("" & MODULE_ & "-Init " & " Added site " & sSite, False)

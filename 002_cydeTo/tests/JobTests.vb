@@ -15,11 +15,15 @@ Public Class JobTests
 
     <Fact>
     Sub StartInitAppliesTheKeyAndTheServerSites()
+        RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "Site1", QuickEncrypt("PORT:40000", ""))
         Dim m As Integer = Mark()
-        Assert.Equal(CShort(enum_init_result.Success), Init())
+        Dim Result As Short = Init()
+        RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "Site1", "")
+        Assert.Equal(CShort(enum_init_result.Success), Result)
         Dim j() As String = Journal(m)
         Assert.Contains("Action 142 " & gl_LSP_key & " 0 0 0 0 0", j)
         Assert.Contains("AddURL http://127.0.0.1/ 1 1 123", j)
+        Assert.Contains("Action 107 0 0 0 0 40000 255", j)
     End Sub
 
     <Fact>
@@ -233,10 +237,17 @@ Public Class JobTests
         gl_WebMajVersion = 9
         gl_WebMinVersion = 9
         Global.cydeTo.My.MyProject.Forms.FrmTray.Inet_Tray.Proxy = ""
+        WriteToLog("Update test", True)
+        Dim LogFile As String = Path.Combine(WELLAVIO_TEMP_PATH, "Wellavio.log")
+        Dim Before As Integer = File.ReadAllText(LogFile).Length
         Tick(New FrmTray, "mnuUpdateApp_Click")
         Assert.Contains("Setup7.exe /split " & WELLAVIO_TEMP_PATH, ProgramsLog("Setup7.exe"))
+        ' Both msiexec runs, the uninstall (/x) and the install (/i), are started.
+        Assert.Equal(2, Split(File.ReadAllText(LogFile).Substring(Before), "Using TheCmd msiexec.exe ").Length - 1)
         Assert.True(File.Exists(Package))
         Assert.EndsWith(",9.9", Setting("Update"))
+        File.Delete(Path.Combine(WELLAVIO_TEMP_PATH, "Setup7.exe"))
+        Assert.False(ExtractFiles())
     End Sub
 
     <Fact>
