@@ -153,7 +153,7 @@ Module Constants_Renamed
 
     Public Const INTERNET_AUTODIAL_FORCE_ONLINE As Short = &H1
     Public Const INTERNET_AUTODIAL_FORCE_UNATTENDED As Short = &H2
-    Public Const INTERNET_AUTODIAL_FAILIFSECURITYCHECK As Short = &H3
+    Public Const INTERNET_AUTODIAL_FAILIFSECURITYCHECK As Short = &H4
 
     ''' <summary>
     ''' Numeric driver command codes run without gaps from 100 to 146. Each value must stay unique,

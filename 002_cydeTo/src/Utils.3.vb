@@ -353,13 +353,13 @@ ErrHandler:
                 End If
                 ' The second character from the right picks the portal: 4 personal, 5 standard, 6
                 ' professional.
-                If Mid(TheUser, Len(TheUser) - 1, 1) = "4" Then
+                If Len(TheUser) > 1 AndAlso Mid(TheUser, Len(TheUser) - 1, 1) = "4" Then
                     USER_PERSONAL_PORTAL = True
                 End If
-                If Mid(TheUser, Len(TheUser) - 1, 1) = "5" Then
+                If Len(TheUser) > 1 AndAlso Mid(TheUser, Len(TheUser) - 1, 1) = "5" Then
                     USER_STANDARD_PORTAL = True
                 End If
-                If Mid(TheUser, Len(TheUser) - 1, 1) = "6" Then
+                If Len(TheUser) > 1 AndAlso Mid(TheUser, Len(TheUser) - 1, 1) = "6" Then
                     USER_PROFESSIONAL_PORTAL = True
                 End If
                 'v3.10b added bnei israel package

@@ -47,7 +47,7 @@ PutinTray_Error:
 
             SysDir = System_Directory
 
-            If OS.dwMajorVersion = 5 Then
+            If OS.dwMajorVersion >= 5 Then
                 If WS.FileExists(SysDir & "\drivers\" & PASSTHRU_DRIVER) Or WS.FileExists(SysDir & "\drivers\" & ALTERNATE_PASSTHRU_DRIVER) Then
                     IsInstalledDriver = True
                 End If
@@ -117,7 +117,7 @@ ErrorHandler:
 
         If UBound(sTab) <> 2 Then Exit Function
         If IsNumeric(sTab(0)) And IsNumeric(sTab(1)) And IsNumeric(sTab(2)) Then
-            GetValueFromVersion = sTab(2) + sTab(1) * 100 + CInt(sTab(0)) * 1000
+            GetValueFromVersion = sTab(2) + sTab(1) * 1000 + CInt(sTab(0)) * 1000000
         End If
 
     End Function

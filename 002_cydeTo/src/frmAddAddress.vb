@@ -47,6 +47,7 @@ Friend Class frmAddAddress
 			' Entries over 120 characters are reported and not passed to oVxD.AddURL.
 			If Len(sURL) > 120 Then
 				Message(42, MsgBoxStyle.OkOnly, "", sURL)
+				GoTo LeaveWithoutAdding
 			Else
 				oVxD.AddURL(sURL, 1, 1, 123)
 			End If

@@ -217,13 +217,13 @@ Friend Class frmSites
 					Case "CTLAD" ' STR_IO_CONTROL_CODE_ADD
 						SizeSiteString = Split(Site_As_String(2), ".")
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_ADD")
-						If Not oVxD Is Nothing Then
+						If Not oVxD Is Nothing And UBound(SizeSiteString) = 3 Then
 							oVxD.Action(100, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
 						End If
 					Case "CTLRMV" ' STR_IO_CONTROL_CODE_REMOVE
 						SizeSiteString = Split(Site_As_String(2), ".")
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_REMOVE")
-						If Not oVxD Is Nothing Then
+						If Not oVxD Is Nothing And UBound(SizeSiteString) = 3 Then
 							oVxD.Action(101, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 0)
 						End If
 					Case "CTLRMA" ' STR_IO_CONTROL_CODE_REMOVE_ALL
@@ -360,6 +360,7 @@ FaultHandlerLoadSites:
 			myConnection.Close()
 		Catch excpt As Exception
 			Call ErrHnd("frmSites-SetupDatabase " & Err.Description)
+			If Not myConnection Is Nothing Then myConnection.Close()
 		End Try
 	End Function
 End Class
