@@ -4,12 +4,12 @@ set -euo pipefail
 cd "$(dirname "$0")"
 PORT=${PORT:-8099}
 export MONO_IOMAP=all
-for p in 001_part/src 001_part/example 001_part/tests stubs/server stubs/fakeapp 002_cydeTo/src 002_cydeTo/tests; do
+for p in DataForm/src DataForm/example DataForm/tests stubs/server stubs/fakeapp cydeTo/src cydeTo/tests; do
   dotnet build "$p" -v q -nologo
 done
-gcc -shared -fPIC -o 002_cydeTo/src/bin/Debug/net48/libkernel32.so stubs/kernel32.c
-cp 002_cydeTo/src/bin/Debug/net48/libkernel32.so 002_cydeTo/tests/bin/Debug/net48/
-TESTAPP=$PWD/002_cydeTo/tests/bin/Debug/net48
+gcc -shared -fPIC -o cydeTo/src/bin/Debug/net48/libkernel32.so stubs/kernel32.c
+cp cydeTo/src/bin/Debug/net48/libkernel32.so cydeTo/tests/bin/Debug/net48/
+TESTAPP=$PWD/cydeTo/tests/bin/Debug/net48
 # libgdiplus opens App_Path() & "\imglogo-PureNet.bmp" literally (MONO_IOMAP maps managed access only).
 ln -sf "$TESTAPP/imglogo-PureNet.bmp" "$TESTAPP\imglogo-PureNet.bmp"
 # Remote assistance starts Apps\RemoteWellavio.exe: the stand-in program under that name.
@@ -31,6 +31,6 @@ restore() {
 trap restore EXIT
 sleep 1
 RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
-http_proxy=http://127.0.0.1:$PORT mono "$RUNNER" 001_part/tests/bin/Debug/net48/DataForm.Tests.dll
+http_proxy=http://127.0.0.1:$PORT mono "$RUNNER" DataForm/tests/bin/Debug/net48/DataForm.Tests.dll
 mkdir -p "$SCRATCH/tmp"
-PORT=$PORT TMPDIR=$SCRATCH/tmp timeout 900 xvfb-run -a mono "$RUNNER" 002_cydeTo/tests/bin/Debug/net48/cydeTo.Tests.dll -noshadow
+PORT=$PORT TMPDIR=$SCRATCH/tmp timeout 900 xvfb-run -a mono "$RUNNER" cydeTo/tests/bin/Debug/net48/cydeTo.Tests.dll -noshadow

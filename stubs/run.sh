@@ -5,7 +5,7 @@
 set -euo pipefail
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 PORT=${PORT:-8099}
-APP=$ROOT/002_cydeTo/src/bin/Debug/net48
+APP=$ROOT/cydeTo/src/bin/Debug/net48
 FAKE=$ROOT/stubs/fakeapp/bin/Debug/net48/FakeApp.exe
 BIN=$APP/standin-bin
 mkdir -p "$BIN" "$APP/Apps"
