@@ -12,8 +12,8 @@ Partial Module Utils
         Dim HexAB As Object
         Dim HexCD As Object
 		
-		HexAB = CStr(Int(bByte / S33))
-		HexCD = bByte - S33 * HexAB
+		HexAB = CStr(Int(bByte / 16))
+		HexCD = bByte - 16 * HexAB
 		
 		If HexAB > 9 Then
 			
@@ -68,42 +68,42 @@ Partial Module Utils
 
         Select Case lastdig
             Case "A"
-                num = S42
+                num = 10
             Case "B"
-                num = S32
+                num = 11
             Case "C"
-                num = S12
+                num = 12
             Case "D"
                 num = 13
             Case "E"
-                num = S23
+                num = 14
             Case "F"
-                num = S43
+                num = 15
             Case Else
                 num = CDbl(lastdig)
         End Select
 
         Select Case Left(hexnum, 1)
             Case "0"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "1"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "2"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "3"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "4"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "5"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "6"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "7"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "8"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "9"
-                secdig = S33 * CShort(Left(hexnum, 1)) + num
+                secdig = 16 * CShort(Left(hexnum, 1)) + num
             Case "A"
                 secdig = 160 + num
             Case "B"

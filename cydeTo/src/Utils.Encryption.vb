@@ -328,7 +328,7 @@ ErrorHandler:
                 Exit Function
             End If
 
-            If Len(strCipher) < S42 Then
+            If Len(strCipher) < 10 Then
                 ErrHnd(("Utils-DecryptText " & errInvalidSize.ToString & " Bad Text Length"))
                 DecryptText = -1
                 Exit Function

@@ -384,7 +384,7 @@ DisplayER:
                 Case 4
                     SERVERFILTERING_IP1 = 192
                     SERVERFILTERING_IP2 = 168
-                    SERVERFILTERING_IP3 = S42
+                    SERVERFILTERING_IP3 = 10
                     SERVERFILTERING_IP4 = 1
                     SERVERFILTERING_TITLE = "NTV"
                     SERVERFILTERING_URL = "192.168.10.1"
