@@ -391,7 +391,7 @@ again1:
             BlockVxd("Comm-mnuSwitchUser_Click")
 
             If gl_UserAccess = 7777 Or gl_UserAccess = 7778 Or USER_OPEN_ALL_SITES Then
-                oVxD.Action(104, 256, 256, 256, 256, 256, 255)
+                oVxD.Action(IO_CONTROL_CODE_ALLOW_ALL, 256, 256, 256, 256, 256, 255)
                 If Not NooVxDDr Then
                 End If
             End If
@@ -925,7 +925,7 @@ ErrHandler:
 
             If SELECTED_ISP > 0 Then
 
-                oVxD.Action(100, Val(SERVERFILTERING_IP1), Val(SERVERFILTERING_IP2), Val(SERVERFILTERING_IP3), Val(SERVERFILTERING_IP4), 0, 255)
+                oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, Val(SERVERFILTERING_IP1), Val(SERVERFILTERING_IP2), Val(SERVERFILTERING_IP3), Val(SERVERFILTERING_IP4), 0, 255)
                 oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
 
                 SetProxy(TheInet)
@@ -971,7 +971,7 @@ ErrHandler:
                     End If
                     ' Unprotect Plugins
 
-                    oVxD.Action(129, 1, 0, 0, 0, 0, 0) ' 1 = Unprotect plugins
+                    oVxD.Action(IO_CONTROL_DRIVER_INITIALIZED, 1, 0, 0, 0, 0, 0) ' 1 = Unprotect plugins
 
                     Exit Function
 
@@ -984,7 +984,7 @@ ErrHandler:
             For i = 1 To 4
                 SetServerFilteringValues(i)
 
-                oVxD.Action(100, Val(SERVERFILTERING_IP1), Val(SERVERFILTERING_IP2), Val(SERVERFILTERING_IP3), Val(SERVERFILTERING_IP4), 0, 255)
+                oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, Val(SERVERFILTERING_IP1), Val(SERVERFILTERING_IP2), Val(SERVERFILTERING_IP3), Val(SERVERFILTERING_IP4), 0, 255)
                 oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
 
                 SetProxy(TheInet)
@@ -1092,7 +1092,7 @@ ErrHandler:
                 ' more than 24 hours
                 If DateDiff("h", gl_blockedHours_Now, Now) > 24 Then
                     ' Block again
-                    oVxD.Action(113, 0, 0, 0, 0, 0, 0)
+                    oVxD.Action(IO_CONTROL_BLOCK_DRIVER, 0, 0, 0, 0, 0, 0)
                     WriteToLog("Blocking all from TimeBlockedHours-Tick", True)
 
                     If Not NooVxDDr Then
@@ -1122,7 +1122,7 @@ ErrHandler:
             If strDay = "0" Then ' Block
 
                 If Prev_Block_Action <> 0 Then
-                    oVxD.Action(113, 0, 0, 0, 0, 0, 0)
+                    oVxD.Action(IO_CONTROL_BLOCK_DRIVER, 0, 0, 0, 0, 0, 0)
                     WriteToLog("TRAFFIC BLOCKED")
                     WriteToLog("Blocking all from TimerBlockedHours-Tick", True)
 
@@ -1130,7 +1130,7 @@ ErrHandler:
                 Prev_Block_Action = 0
             Else
                 If Prev_Block_Action <> 1 Then
-                    oVxD.Action(130, 0, 0, 0, 0, 0, 0)
+                    oVxD.Action(IO_CONTROL_UNBLOCK_DRIVER, 0, 0, 0, 0, 0, 0)
                     WriteToLog("TRAFFIC OPEN")
                 End If
                 Prev_Block_Action = 1
@@ -1160,27 +1160,27 @@ ErrHandler:
         Dim i As Integer
 
         Try
-            oVxD.Action(124, x, 0, 0, 0, 0, 0)
+            oVxD.Action(IO_CONTROL_CYDETO_CHECKALIVE, x, 0, 0, 0, 0, 0)
 
-            If x <> 770 Then
+            If x <> CHECK_ALIVE Then
                 TimerComponentsAlive_Counter = TimerComponentsAlive_Counter + 1
 
                 For i = 1 To 5
                     System.Threading.Thread.Sleep(4000)
 
-                    oVxD.Action(124, x, 0, 0, 0, 0, 0)
+                    oVxD.Action(IO_CONTROL_CYDETO_CHECKALIVE, x, 0, 0, 0, 0, 0)
 
-                    If x = 770 Then ' LP OK
+                    If x = CHECK_ALIVE Then ' LP OK
                         TimerComponentsAlive_Counter = 0
                         Exit Sub
                     ElseIf x = 769 Then
 
                         WriteToLog("DLL in constant error state. Recovering", True)
-                        LSP_StartService(1)
+                        LSP_StartService(START_SERVICE)
 
                         TimerComponentsAlive_Counter = 0
                         System.Threading.Thread.Sleep(4000)
-                        oVxD.Action(143, x, 0, 0, 0, 0, 0)
+                        oVxD.Action(IO_CONTROL_CHECK_GLOBAL_KEY, x, 0, 0, 0, 0, 0)
                         WriteToLog("Comm-TimerComponentsAlive_Tick - LP_Key is " & x & " - should be " & gl_LSP_key & " (recovering 1)", True)
 
                         LSP_Recover()
@@ -1193,9 +1193,9 @@ ErrHandler:
                 WriteToLog("DLL did not respond after 5 tries. Recovering", True)
 
                 ' Recover
-                LSP_StartService(1)
+                LSP_StartService(START_SERVICE)
                 System.Threading.Thread.Sleep(4000)
-                oVxD.Action(143, x, 0, 0, 0, 0, 0)
+                oVxD.Action(IO_CONTROL_CHECK_GLOBAL_KEY, x, 0, 0, 0, 0, 0)
 
                 WriteToLog("Comm-TimerComponentsAlive_Tick - LP_Key is " & x & " - should be " & gl_LSP_key & " (recovering 2)", True)
 
@@ -1204,7 +1204,7 @@ ErrHandler:
             Else
                 ' LP_OK
                 TimerComponentsAlive_Counter = 0
-                oVxD.Action(143, x, 0, 0, 0, 0, 0)
+                oVxD.Action(IO_CONTROL_CHECK_GLOBAL_KEY, x, 0, 0, 0, 0, 0)
 
                 If x <> gl_LSP_key Then
 

@@ -187,7 +187,7 @@ Partial Module Utils
         If SERVER_FILTERING_MODE Then
             If CheckServerFilteringOnly Then
                 If SELECTED_ISP > 0 Then
-                    oVxD.Action((100), CInt(Val(CStr(SERVERFILTERING_IP1))), CInt(Val(CStr(SERVERFILTERING_IP2))), CInt(Val(CStr(SERVERFILTERING_IP3))), CInt(Val(CStr(SERVERFILTERING_IP4))), 0, 255)
+                    oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(CStr(SERVERFILTERING_IP1))), CInt(Val(CStr(SERVERFILTERING_IP2))), CInt(Val(CStr(SERVERFILTERING_IP3))), CInt(Val(CStr(SERVERFILTERING_IP4))), 0, 255)
                     oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
                     SetProxy(TheInet)
                     strPage = TheInet.OpenURL(SERVERFILTERING_PAGEa)
@@ -220,7 +220,7 @@ Partial Module Utils
                             Exit Function
                         End If
 
-                        oVxD.Action((129), 1, 0, 0, 0, 0, 0)
+                        oVxD.Action(IO_CONTROL_DRIVER_INITIALIZED, 1, 0, 0, 0, 0, 0)
                         WriteToLog("CheckIfBlocked " & WELLAVIO_URL_INIT & "Login.aspx" & strPage, False)
                         Exit Function
                     End If
@@ -228,7 +228,7 @@ Partial Module Utils
 
                 For lngLoop = 1 To 4
                     SetServerFilteringValues(lngLoop)
-                    oVxD.Action((100), CInt(Val(CStr(SERVERFILTERING_IP1))), CInt(Val(CStr(SERVERFILTERING_IP2))), CInt(Val(CStr(SERVERFILTERING_IP3))), CInt(Val(CStr(SERVERFILTERING_IP4))), 0, 255)
+                    oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(CStr(SERVERFILTERING_IP1))), CInt(Val(CStr(SERVERFILTERING_IP2))), CInt(Val(CStr(SERVERFILTERING_IP3))), CInt(Val(CStr(SERVERFILTERING_IP4))), 0, 255)
                     oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
                     SetProxy(TheInet)
                     strPage = TheInet.OpenURL(SERVERFILTERING_PAGEa)

@@ -179,16 +179,16 @@ Const MODULE_ As String = "UTILS-"
         ' filter before any other action.
         gl_LSP_key = Now.Hour * 1111 + Now.Minute * 60 + Now.Second
         ErrHnd("" & MODULE_ & "-Init " & " Set gl_LSP_Key")
-        oVxD.Action(142, gl_LSP_key, 0, 0, 0, 0, 0)
+        oVxD.Action(IO_CONTROL_SET_GLOBAL_KEY, gl_LSP_key, 0, 0, 0, 0, 0)
 
         Call EnableWellavioSite()
 
-        ' i is read back after the call. Only 770 skips the restart; 769 shows message 101 without
-        ' retrying; any other value restores and reloads the INI file, checks again and ends the
-        ' app if it is still not 770.
-        oVxD.Action(124, i, 0, 0, 0, 0, 0)
-        If i <> 770 Then
-            LSP_StartService(1)
+        ' i is read back after the call. Only CHECK_ALIVE skips the restart; 769 shows message 101
+        ' without retrying; any other value restores and reloads the INI file, checks again and
+        ' ends the app if it is still not CHECK_ALIVE.
+        oVxD.Action(IO_CONTROL_CYDETO_CHECKALIVE, i, 0, 0, 0, 0, 0)
+        If i <> CHECK_ALIVE Then
+            LSP_StartService(START_SERVICE)
             Threading.Thread.Sleep(1000)
 
             If i = 769 Then
@@ -197,8 +197,8 @@ Const MODULE_ As String = "UTILS-"
                 Call LSP_RestoreINIFile()
                 Call LSP_LoadINIFile()
                 Sleep(2000)
-                oVxD.Action(124, i, 0, 0, 0, 0, 0)
-                If i <> 770 Then
+                oVxD.Action(IO_CONTROL_CYDETO_CHECKALIVE, i, 0, 0, 0, 0, 0)
+                If i <> CHECK_ALIVE Then
                     Call Message(99, MsgBoxStyle.OkOnly, "", "-dll-")
                     Call End_App("-Init ", 0, False)
                 End If
@@ -206,15 +206,15 @@ Const MODULE_ As String = "UTILS-"
         End If
 
         If GL_DEBUG_LSP_STATE Then
-            oVxD.Action(103, 1, 1, 1, 1, 1, 1)
+            oVxD.Action(IO_CONTROL_CODE_DEBUG_MODE, 1, 1, 1, 1, 1, 1)
         Else
-            oVxD.Action(103, 0, 0, 0, 0, 0, 0)
+            oVxD.Action(IO_CONTROL_CODE_DEBUG_MODE, 0, 0, 0, 0, 0, 0)
 
         End If
 
-        oVxD.Action(133, 1, 0, 0, 0, 0, 0)
+        oVxD.Action(IO_CONTROL_BLOCK_OFFENDING_BLOC, 1, 0, 0, 0, 0, 0)
 
-        oVxD.Action(110, 1, 0, 0, 0, 0, 0)
+        oVxD.Action(IO_CONTROL_FILTER_BY, FILTER_BY_URL, 0, 0, 0, 0, 0)
 
         ' Repeated after the possible restart and INI reload above, so the provider's sites are
         ' added again.
@@ -238,7 +238,7 @@ Const MODULE_ As String = "UTILS-"
                         ' Needs at least four dot-separated parts; extra parts are ignored and Val
                         ' turns non-numeric parts into 0.
                         If UBound(arrIP) > 2 Then
-                            oVxD.Action(100, CInt(Val(arrIP(0))), CInt(Val(arrIP(1))), CInt(Val(arrIP(2))), CInt(Val(arrIP(3))), 0, 255)
+                            oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(arrIP(0))), CInt(Val(arrIP(1))), CInt(Val(arrIP(2))), CInt(Val(arrIP(3))), 0, 255)
 
                         End If
                     End If
@@ -246,7 +246,7 @@ Const MODULE_ As String = "UTILS-"
                     If Not oVxD Is Nothing And Len(sSite) > 5 Then
                         ' CInt fails on a non-numeric port, which sends Init to Err_Handler and
                         ' skips the remaining steps.
-                        oVxD.Action(107, 0, 0, 0, 0, CInt(Right(sSite, Len(sSite) - 5)), 255)
+                        oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT, 0, 0, 0, 0, CInt(Right(sSite, Len(sSite) - 5)), 255)
                     End If
                 Else
                     WriteToLog("" & MODULE_ & "-Init " & " Added site " & sSite, False)

@@ -64,7 +64,7 @@ Friend Class frmAddAddress
 					' without adding.
 					If CDbl(txtURL.Text) > 0 And CDbl(txtURL.Text) < 65535 Then
 						'add local port
-						oVxD.Action(107,  , , , , RegToPort(CDbl(txtURL.Text)), 255)
+						oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT,  , , , , RegToPort(CDbl(txtURL.Text)), 255)
 						' for the registry:
 						mRegTool.hKey = Hkeys.HKEY_LOCAL_MACHINE
 						mRegTool.RegistryPath = "System\CurrentControlSet\Control"
@@ -96,7 +96,7 @@ Friend Class frmAddAddress
 				DoAdd = MakeIP(txtURL.Text, ip1, ip2, ip3, ip4)
 				If DoAdd Then
 					'New 3.1.17 - single SOCK descriptor for IP to be enough
-					oVxD.Action(100, ip1, ip2, ip3, ip4, 0, 255)
+					oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, ip1, ip2, ip3, ip4, 0, 255)
 					DoAdd = True
 					' Stores into the first empty Site1 to Site20; setting Cnt to 20 ends the
 					' loop.

@@ -43,7 +43,7 @@ Public Class frmDoCube
         Dim u As Integer
         u = 0
         Try
-            oVxD.Action(&H90, u, 0, 0, 0, 0, 0)
+            oVxD.Action(IO_CONTROL_WRITE_BLOCKED_ADDRESSES, u, 0, 0, 0, 0, 0)
         Catch ex As Exception
 
         End Try

@@ -125,21 +125,21 @@ Friend Class frmSites
 						WriteToLog("Comm-LoadSites -  BLOCK_OFFENDING_PAGE ")
 						If UBound(Site_As_String) > 1 Then
 							If Len(Site_As_String(2)) >= 0 Then
-								oVxD.Action(138, CInt(Val(Site_As_String(2))), 0, 0, 0, 0, 0)
+								oVxD.Action(IO_CONTROL_CONTENT_FILTERING_LEVEL, CInt(Val(Site_As_String(2))), 0, 0, 0, 0, 0)
 							End If
 						End If
 					Case "BOP" ' BLOCK_OFFENDING_PAGE
 						WriteToLog("Comm-LoadSites -  BLOCK_OFFENDING_PAGE ")
 						If UBound(Site_As_String) > 1 Then
 							If Len(Site_As_String(2)) >= 0 Then
-								oVxD.Action(132, 1, 0, 0, 0, 0, 0)
+								oVxD.Action(IO_CONTROL_BLOCK_OFFENDING_PAGE, 1, 0, 0, 0, 0, 0)
 							End If
 						End If
 					Case "BOB" 'Security mode: Block Offending Blocs
 						WriteToLog("Comm-LoadSites -  BLOCK_OFFENDING_BLOC ")
 						If UBound(Site_As_String) > 1 Then
 							If Len(Site_As_String(2)) >= 0 Then
-								oVxD.Action(133, 1, 0, 0, 0, 0, 0)
+								oVxD.Action(IO_CONTROL_BLOCK_OFFENDING_BLOC, 1, 0, 0, 0, 0, 0)
 							End If
 						End If
 					Case "BLH" 'Block hours
@@ -157,9 +157,9 @@ Friend Class frmSites
 							If Len(Site_As_String(2)) >= 0 Then
 								' The values 1, 4 and 5 all select the black-list branch.
 								If IsIn(CInt(Val(Site_As_String(2))), 1, 4, 5, -9999) Then 'ACL_BLACK_LIST
-									oVxD.Action(127, 0, 0, 0, 0, 0, 0)
+									oVxD.Action(IO_CONTROL_REPORT_VISITED_SITES, 0, 0, 0, 0, 0, 0)
 									IS_BLACK_LIST = True
-									oVxD.Action(114, 1, 0, 0, 0, 0, 255)
+									oVxD.Action(IO_CONTROL_SET_ACTIVE_LIST, 1, 0, 0, 0, 0, 255)
 									Url_for_reg_entry = "Software\"
 									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RBL", 1)
 									Url_for_reg_entry = "Software\"
@@ -167,7 +167,7 @@ Friend Class frmSites
 								End If
 								If Val(Site_As_String(2)) = 2 Then 'ACL_REMOTE_WHITE_LIST
 									IS_REMOTE_WHITE_LIST = True
-									oVxD.Action(114, 2, 0, 0, 0, 0, 255)
+									oVxD.Action(IO_CONTROL_SET_ACTIVE_LIST, 2, 0, 0, 0, 0, 255)
 									Url_for_reg_entry = "Software\"
 									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RWL", 1)
 									Url_for_reg_entry = "Software\"
@@ -175,7 +175,7 @@ Friend Class frmSites
 								End If
 								If Val(Site_As_String(2)) = 3 Then
 									IS_REMOTE_GRAY_LIST = True
-									oVxD.Action(114, 3, 0, 0, 0, 0, 255)
+									oVxD.Action(IO_CONTROL_SET_ACTIVE_LIST, 3, 0, 0, 0, 0, 255)
 									Url_for_reg_entry = "Software\"
 									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RGL", 1)
 									Url_for_reg_entry = "Software\"
@@ -193,7 +193,7 @@ Friend Class frmSites
 						If UBound(SizeSiteString) = 3 Then
 							WriteToLog("Comm-LoadSites - SITE_STRING" & SizeSiteString(0) & " " & SizeSiteString(1) & " " & SizeSiteString(2) & " " & SizeSiteString(3))
 							If Not oVxD Is Nothing Then
-								oVxD.Action(100, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
+								oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
 							End If
 						End If
 					Case "BLK"
@@ -202,29 +202,29 @@ Friend Class frmSites
 							WriteToLog("Comm-LoadSites - (2) " & SizeSiteString(0) & " " & SizeSiteString(1) & " " & SizeSiteString(2) & " " & SizeSiteString(3))
 							If Not oVxD Is Nothing Then
 								' Only the first and second dotted parts reach the driver.
-								oVxD.Action(107, CInt(Val(SizeSiteString(0))), 0, 0, 0, CInt(Val(SizeSiteString(1))), 255)
+								oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT, CInt(Val(SizeSiteString(0))), 0, 0, 0, CInt(Val(SizeSiteString(1))), 255)
 							End If
 						End If
 					Case "PRT"
 						WriteToLog("Comm-LoadSites - Added Port " & Site_As_String(2))
 						If Not oVxD Is Nothing Then
-							oVxD.Action(107, 0, 0, 0, 0, CInt(Val(Site_As_String(2))), 255)
+							oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT, 0, 0, 0, 0, CInt(Val(Site_As_String(2))), 255)
 						End If
 					Case "CTLBD" ' STR_IO_CONTROL_BLOCK_DRIVER
 						WriteToLog("Comm-LoadSites - IO_CONTROL_BLOCK_DRIVER ", True)
-						oVxD.Action(113, 0, 0, 0, 0, 0, 0)
+						oVxD.Action(IO_CONTROL_BLOCK_DRIVER, 0, 0, 0, 0, 0, 0)
 						WriteToLog("LoadSites: Blocking all", True)
 					Case "CTLAD" ' STR_IO_CONTROL_CODE_ADD
 						SizeSiteString = Split(Site_As_String(2), ".")
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_ADD")
 						If Not oVxD Is Nothing And UBound(SizeSiteString) = 3 Then
-							oVxD.Action(100, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
+							oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
 						End If
 					Case "CTLRMV" ' STR_IO_CONTROL_CODE_REMOVE
 						SizeSiteString = Split(Site_As_String(2), ".")
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_REMOVE")
 						If Not oVxD Is Nothing And UBound(SizeSiteString) = 3 Then
-							oVxD.Action(101, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 0)
+							oVxD.Action(IO_CONTROL_CODE_REMOVE, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 0)
 						End If
 					Case "CTLRMA" ' STR_IO_CONTROL_CODE_REMOVE_ALL
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_REMOVE_ALL")
@@ -233,11 +233,11 @@ Friend Class frmSites
 						End If
 					Case "CTLDBG" ' STR_IO_CONTROL_CODE_DEBUG_MODE
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_DEBUG_MODE")
-						oVxD.Action(103, 1, 1, 1, 1, 1, 1)
+						oVxD.Action(IO_CONTROL_CODE_DEBUG_MODE, 1, 1, 1, 1, 1, 1)
 					Case "CTLAA" ' STR_IO_CONTROL_ALLOW_ALL
 						WriteToLog("Comm-LoadSites -  STR_IO_CONTROL_CODE_ALLOW_ALL")
 						If Not oVxD Is Nothing Then
-							oVxD.Action(104, 0, 0, 0, 0, 0, 0)
+							oVxD.Action(IO_CONTROL_CODE_ALLOW_ALL, 0, 0, 0, 0, 0, 0)
 							gl_ALLOW_ALL = True
 						End If
 						' This marker makes the non-empty check after the loop call
@@ -247,7 +247,7 @@ Friend Class frmSites
 					Case "CTLFB" ' IO_CONTROL_FILTER_BY
 						WriteToLog("Comm-LoadSites - IO_CONTROL_FILTER_BY")
 						If Not oVxD Is Nothing Then
-							oVxD.Action(110, CInt(Val(Site_As_String(2))), 0, 0, 0, 0, 0)
+							oVxD.Action(IO_CONTROL_FILTER_BY, CInt(Val(Site_As_String(2))), 0, 0, 0, 0, 0)
 						End If
 					Case "CTLEU" ' STR_IO_CONTROL_ENABLE_URL
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_ENABLE_URL " & Site_As_String(2))
@@ -262,13 +262,13 @@ Friend Class frmSites
 					Case "CTLBD" 'STR_IO_CONTROL_BLOCK_DRIVER
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_BLOCK_DRIVER ", True)
 						If Not oVxD Is Nothing Then
-							oVxD.Action(113, 0, 0, 0, 0, 0, 0)
+							oVxD.Action(IO_CONTROL_BLOCK_DRIVER, 0, 0, 0, 0, 0, 0)
 						End If
 						WriteToLog("LoadSites: Blocking all", True)
 					Case "AAAP" ' STR_IO_CONTROL_ALLOW_ALL_AND_REPORT
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_ALLOW_ALL_AND_REPORT ")
 						If Not oVxD Is Nothing Then
-							oVxD.Action(123, 0, 0, 0, 0, 0, 0)
+							oVxD.Action(IO_CONTROL_ALLOW_ALL_AND_REPORT, 0, 0, 0, 0, 0, 0)
 							gl_ALLOW_ALL = True
 						End If
 				End Select
