@@ -144,7 +144,7 @@ Friend Class FrmTray
         lblVolume.Visible = False
         txtCode.Visible = False
         cmdOK.Enabled = True
-        cmdOK.Text = Msg(63)
+        cmdOK.Text = Msg(CLOSE_WINDOW)
 
         Dim Wellavio_Exe As String
         Dim System_Directory As String = ""
@@ -198,7 +198,7 @@ Friend Class FrmTray
         lblMessage.Text = lblMessage.Text & System_Directory & vbNewLine
         Me.Refresh()
 
-        lblMessage.Text = lblMessage.Text & Msg(24)
+        lblMessage.Text = lblMessage.Text & Msg(END_OF_CHECKINGS)
         Me.Refresh()
         JustLoaded = False
         WriteToLog("Justload = false in mnuDiagnostics_Click")
@@ -280,7 +280,7 @@ ErrHandler:
             If retval = 2 Then
                 VB6.ShowForm(Me, 0)
                 cmdOK.Enabled = True
-                cmdOK.Text = Msg(63)
+                cmdOK.Text = Msg(CLOSE_WINDOW)
                 TheOption = NONE_OPTION
                 txtCode.Visible = False
 
@@ -334,12 +334,12 @@ ErrHandler:
         On Error GoTo ErrHandler
 
         If OS.dwMajorVersion < 5 Then
-            Message(55, vbOKOnly)
+            Message(WRONG_OS, vbOKOnly)
             Exit Sub
         End If
 
         TheOption = REPAIR_CONNECTION_OPTION
-        cmdOK.Text = Msg(62)
+        cmdOK.Text = Msg(REPAIR_MSG)
         lblMessage.Text = ""
         Resize_Renamed(0)
         FillFields()
@@ -403,7 +403,7 @@ again1:
         Else
             attempts = attempts + 1
             If attempts > 3 Then
-                Message(9, vbOKOnly, WELLAVIO_MESSAGE_TITLE)
+                Message(CANNOT_VALIDATE_USER, vbOKOnly, WELLAVIO_MESSAGE_TITLE)
                 GoTo exit_sub
             Else
                 GL_BYPASS_LOGIN = False
@@ -497,7 +497,7 @@ ErrHandler:
         txtCode.Visible = False
         lblMessage.Visible = True
         cmdOK.Enabled = True
-        cmdOK.Text = Msg(63)
+        cmdOK.Text = Msg(CLOSE_WINDOW)
         TheOption = NONE_OPTION
 
         Resize_Renamed(0)
@@ -760,7 +760,7 @@ ErrHandler:
             If ParString <> "" Then
                 gl_UserName = ParString
             Else
-                Message(78, vbOKOnly)
+                Message(NO_DEFINED_USER, vbOKOnly)
                 Exit Sub
             End If
 
@@ -798,7 +798,7 @@ ErrHandler:
 
                 Block_App = True
 
-                If Not End_App("End_cydeTo", 19, True) Then
+                If Not End_App("End_cydeTo", TERMINATING, True) Then
                     End_cydeTo = False
                     Exit Function
                 End If
@@ -884,7 +884,7 @@ ErrHandler:
             LSP_InstallLSP()
         End If
 
-        Message(65, vbOKOnly) 'Inform the user of the options available for Repair
+        Message(LINE_REPAIRED, vbOKOnly) 'Inform the user of the options available for Repair
 
 exit_sub:
 
@@ -896,7 +896,7 @@ exit_sub:
         txtCode.Text = ""
 
         cmdOK.Enabled = True
-        cmdOK.Text = Msg(63)
+        cmdOK.Text = Msg(CLOSE_WINDOW)
         TheOption = NONE_OPTION
         Resize_Renamed(0)
 
@@ -1247,10 +1247,10 @@ ErrHandler:
                     Me.RightToLeft = System.Windows.Forms.RightToLeft.No
             End Select
 
-            Me.Text = Msg(1)
+            Me.Text = Msg(MAIN_FORM_CAPTION)
 
             If WORKING_OFFLINE Then
-                Me.Text = Me.Text & " (" & Msg(60) & ")"
+                Me.Text = Me.Text & " (" & Msg(CONT_OFFLINE) & ")"
             Else
                 TheInet = frmMain.Inet
                 TheInet.AccessType = InetCtlsObjects.AccessConstants.icUseDefault
@@ -1258,46 +1258,46 @@ ErrHandler:
 
             Me.Text = Me.Text + "            " + GetCmpName()
 
-            mnuPreUninstallation.Text = Msg(31)
+            mnuPreUninstallation.Text = Msg(MNU_TRAY_PRE_INSTALLATION)
 
-            mnuLog.Text = Msg(32)
-            mnuAbout.Text = Msg(33)
+            mnuLog.Text = Msg(MNU_TRAY_LOG_FILE)
+            mnuAbout.Text = Msg(MNU_TRAY_ABOUT)
 
-            mnuAddAddress.Text = Msg(34)
-            mnuDiagnostics.Text = Msg(35)
+            mnuAddAddress.Text = Msg(MNU_TRAY_ADD_ADDRESS)
+            mnuDiagnostics.Text = Msg(MNU_TRAY_DIAGNOSTICS)
 
-            mnuExplorer.Text = Msg(36)
-            mnuOpenExplorer.Text = Msg(37)
+            mnuExplorer.Text = Msg(MNU_TRAY_EXPLORER)
+            mnuOpenExplorer.Text = Msg(MNU_TRAY_OPEN_EXPLORER)
 
-            mnuPopRemove.Text = Msg(38)
-            mnuVersion.Text = Msg(39)
+            mnuPopRemove.Text = Msg(MNU_TRAY_REMOVE)
+            mnuVersion.Text = Msg(MNU_TRAY_VERSION)
 
-            mnuUtils.Text = Msg(40)
-            mnuUpdateSitesList.Text = Msg(43)
-            mnuSwitchUser.Text = Msg(44)
-            mnuSettings.Text = Msg(45)
-            mnuRepair.Text = Msg(54)
-            cmdOK.Text = Msg(63)
-            mnuRemoteAssistance.Text = Msg(89)
+            mnuUtils.Text = Msg(MNU_TRAY_UTILS)
+            mnuUpdateSitesList.Text = Msg(MNU_TRAY_UPDATE_SITES_LIST)
+            mnuSwitchUser.Text = Msg(MNU_TRAY_SWITCH_USER)
+            mnuSettings.Text = Msg(MNU_TRAY_SETTINGS)
+            mnuRepair.Text = Msg(MNU_TRAY_REPAIR)
+            cmdOK.Text = Msg(CLOSE_WINDOW)
+            mnuRemoteAssistance.Text = Msg(MNU_REMOTE_ASSISTANCE)
 
             If TheLanguage = "HE" Then
                 If SERVER_FILTERING_MODE Then
-                    mnuPopShow.Text = Msg(80)
+                    mnuPopShow.Text = Msg(TXT_LORRELIA)
                 Else
-                    mnuPopShow.Text = Msg(81)
+                    mnuPopShow.Text = Msg(TXT_WELLAVIO)
                 End If
 
             Else
-                mnuPopShow.Text = Msg(81)
+                mnuPopShow.Text = Msg(TXT_WELLAVIO)
             End If
 
-            mnuPopRemove.Text = Msg(82)
+            mnuPopRemove.Text = Msg(TXT_EXIT)
 
-            mnuDoCube.Text = Msg(90)
+            mnuDoCube.Text = Msg(TXT_DOCUBE)
             mnuDoCube.Enabled = True
 
 
-            mnuDoSettings.Text = Msg(91)
+            mnuDoSettings.Text = Msg(TXT_DOSETTINGS)
 
             Me.Visible = False
             updateTime(True, "FrmTray-Load")

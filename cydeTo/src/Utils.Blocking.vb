@@ -256,7 +256,7 @@ Partial Module Utils
                             CheckIfBlocked = False
                             BlockVxd("UTILS-CheckIfBlocked")
                             ErrHnd("#frmTray-CheckServerFilteringMode(1_4_2) Server did not acknowledge")
-                            Message(8, MsgBoxStyle.OkOnly, "", "")
+                            Message(INVALID_USER, MsgBoxStyle.OkOnly, "", "")
                             Exit Function
                         End If
 
@@ -285,7 +285,7 @@ Partial Module Utils
         GateWayIP = 123
         CheckIfBlocked = True
 
-        Start_Wait(Msg(66))
+        Start_Wait(Msg(CHECKING_BLOCKING))
         'Filter Not Running - but blocked is always TRUE
         ' When not connected loads a slow loading ISP page, other ISPs "google.com" only returns and error code (400 Bad Request)
         TheInet = frmMain.Inet
@@ -296,7 +296,7 @@ Partial Module Utils
         End_Wait()
 
         If InStr(strPage, "Addsite.aspx?URL=http://www.google.") = 0 Then
-            Message(64, MsgBoxStyle.OkOnly, "", "")
+            Message(DRIVER_NOT_INSTALLED, MsgBoxStyle.OkOnly, "", "")
             WriteToLog("UTILS-CheckIfBlocked - (3) Dll not blocked", True)
         End If
 

@@ -18,7 +18,7 @@ Partial Module Utils
         FrmTray.Hide()
         FrmTray.Resize_Renamed(0)
         FrmTray.Text = MsgTitre
-        If MsgTitre = Msg(72) Then
+        If MsgTitre = Msg(THE_COMPUTER_IS_NOT_CONNECTED) Then
             AddTrayIcon(FrmTray.Handle.ToInt32, GetIcon(1), MsgTitre)
         Else
             AddTrayIcon(FrmTray.Handle.ToInt32, GetIcon(0), MsgTitre)

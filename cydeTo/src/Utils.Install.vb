@@ -23,7 +23,7 @@ Partial Module Utils
                 strFname = GetSysDir() & "\Ntvsrv.msi"
                 If Not FSO.FileExists(strFname) Then
                     ErrHnd("Utils-InstallviaMSI " & strFname & " does not exist")
-                    Message(70, MsgBoxStyle.OkOnly, "", "")
+                    Message(CANNOT_INSTALL_DRIVER, MsgBoxStyle.OkOnly, "", "")
                     InstallviaMSI = False
                     Exit Function
                 End If

@@ -93,7 +93,7 @@ Partial Module Utils
 
         Select Case Init()
             Case enum_init_result.error_exit_with_message
-                Message(10)
+                Message(REINSTALL)
                 End
             Case enum_init_result.Success
                 GetUser(gl_UserName, gl_Password)
@@ -114,14 +114,14 @@ Partial Module Utils
                             frmDialUp.cmbDialNames.SelectedIndex = 0
                             frmDialUp.ShowDialog()
                         End If
-                        If Message(12, MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then End
+                        If Message(CANNOT_CONNECT, MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then End
                         WORKING_OFFLINE = True
                         Exit Do
                     End If
-                    Message(8)
+                    Message(INVALID_USER)
                     Attempts = Attempts + 1
                     If Attempts >= 3 Then
-                        Message(9)
+                        Message(CANNOT_VALIDATE_USER)
                         End
                     End If
                     GL_BYPASS_LOGIN = False

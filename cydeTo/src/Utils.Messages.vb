@@ -375,7 +375,7 @@ Err_rtn:
                 WriteToLog("UTILS-End_App (@@ENG_LANG Ending cydeTo called from " & origin & ")", True)
             End If
             If AskUser Then
-                res = Message(93, MsgBoxStyle.YesNo)
+                res = Message(MSG_EXIT_CYDETO, MsgBoxStyle.YesNo)
                 ' 1 is OK and 6 is Yes. Any other answer, including 0 from a failed Message call,
                 ' cancels before anything is changed.
                 If res <> 1 And res <> 6 Then

@@ -58,14 +58,15 @@ ErrHandler:
     End Function
 
     ''' <summary>
-    ''' Downloads the user's command list and applies it; Message(56) when that fails.
+    ''' Downloads the user's command list and applies it; Message(CANNOT_GET_LIST_OF_SITES) when that
+    ''' fails.
     ''' </summary>
     Public Function GetSites() As Boolean
         Dim StrResult As String
 
         On Error GoTo ErrHandler
         GetSites = False
-        Start_Wait(Msg(23))
+        Start_Wait(Msg(DOWNLOADING_SITES))
         SetProxy(TheInet)
         StrResult = TheInet.OpenURL(WELLAVIO_URL_INIT & GET_ALLOWED_SITES_ASPX & "?UserID=" & MakeUserID(), InetCtlsObjects.DataTypeConstants.icString)
         End_Wait()
@@ -73,7 +74,7 @@ ErrHandler:
             SetLastUpdated()
             GetSites = True
         Else
-            Message(56)
+            Message(CANNOT_GET_LIST_OF_SITES)
         End If
         Exit Function
 ErrHandler:
@@ -165,7 +166,7 @@ ErrHandler:
         If gl_UserCanUpdate = 0 Then Exit Function
         If New Version(gl_WebMajVersion, gl_WebMinVersion, 0, gl_WebRevision) <= My.Application.Info.Version Then Exit Function
 
-        Start_Wait(Msg(79))
+        Start_Wait(Msg(WAIT_UNTIL_END_OF_PROCESS))
         SetProxy(FrmTray.Inet_Tray)
         Data = FrmTray.Inet_Tray.OpenURL(WELLAVIO_URL_INIT & "Updates/" & FileName, InetCtlsObjects.DataTypeConstants.icByteArray)
         If TypeOf Data Is Byte() Then

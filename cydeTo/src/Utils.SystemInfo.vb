@@ -432,7 +432,7 @@ ErrHandler:
 
             If App_PrevInstance() Then
                 If Verbose Then
-                    Message(53, MsgBoxStyle.OkOnly, WELLAVIO_MESSAGE_TITLE, "")
+                    Message(PREVIOUS_INSTANCE_RUNNING, MsgBoxStyle.OkOnly, WELLAVIO_MESSAGE_TITLE, "")
                 End If
                 CheckPrevInstance = True
             Else

@@ -192,14 +192,14 @@ Const MODULE_ As String = "UTILS-"
             Threading.Thread.Sleep(1000)
 
             If i = 769 Then
-                Call Message(101, MsgBoxStyle.OkOnly, "", "-dll-")
+                Call Message(MSG_LSP_IN_ERROR, MsgBoxStyle.OkOnly, "", "-dll-")
             Else
                 Call LSP_RestoreINIFile()
                 Call LSP_LoadINIFile()
                 Sleep(2000)
                 oVxD.Action(IO_CONTROL_CYDETO_CHECKALIVE, i, 0, 0, 0, 0, 0)
                 If i <> CHECK_ALIVE Then
-                    Call Message(99, MsgBoxStyle.OkOnly, "", "-dll-")
+                    Call Message(MSG_INVALID_LP_INSTALLATION, MsgBoxStyle.OkOnly, "", "-dll-")
                     Call End_App("-Init ", 0, False)
                 End If
             End If
@@ -269,16 +269,17 @@ Const MODULE_ As String = "UTILS-"
         End If
 
 
-        ' In these modes a failed check marks the computer as not connected, shows Msg(72) in the
-        ' tray and returns no_session without running anything further.
+        ' In these modes a failed check marks the computer as not connected, shows
+        ' Msg(THE_COMPUTER_IS_NOT_CONNECTED) in the tray and returns no_session without running
+        ' anything further.
         If SERVER_FILTERING_MODE Or AUTOSTART_MODE Then
 
             RaU = True
             If Not CheckIfBlocked(RaU) Then
-                Call WriteToLog("" & MODULE_ & "-Init " & " - " & Msg(72), False)
+                Call WriteToLog("" & MODULE_ & "-Init " & " - " & Msg(THE_COMPUTER_IS_NOT_CONNECTED), False)
 
                 THE_COMPUTER_IS_NOT_CONNECTED_STATE = True
-                Call PutinTray("Utils-Init", Msg(72))
+                Call PutinTray("Utils-Init", Msg(THE_COMPUTER_IS_NOT_CONNECTED))
                 Init = enum_init_result.no_session
 
                 Exit Function
@@ -313,7 +314,7 @@ Err_Handler:
             oVxD.AddURL(SECONDARY_WELLAVIO_IP_INIT, 1, 1, 123)
             oVxD.AddURL(TERTIARY_WELLAVIO_IP_INIT, 1, 1, 123)
         Else
-            ErrHnd(Msg(42) + WELLAVIO_URL_INIT)
+            ErrHnd(Msg(URL_TOO_LONG) + WELLAVIO_URL_INIT)
         End If
 
 Exit_Handler:

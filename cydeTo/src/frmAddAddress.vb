@@ -46,7 +46,7 @@ Friend Class frmAddAddress
 			End If
 			' Entries over 120 characters are reported and not passed to oVxD.AddURL.
 			If Len(sURL) > 120 Then
-				Message(42, MsgBoxStyle.OkOnly, "", sURL)
+				Message(URL_TOO_LONG, MsgBoxStyle.OkOnly, "", sURL)
 				GoTo LeaveWithoutAdding
 			Else
 				oVxD.AddURL(sURL, 1, 1, 123)
@@ -54,7 +54,7 @@ Friend Class frmAddAddress
 			'change the registered website
 			RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "RegisterSite", IPstr)
 			'new message: (cydeTo already configured to access this site.)
-			Message(29, MsgBoxStyle.OkOnly, "", sURL)
+			Message(ADDED_SITE, MsgBoxStyle.OkOnly, "", sURL)
 		Else
 			' The Port option is checked in the designer while hidden, so this branch runs when no
 			' visible option was chosen.
@@ -79,11 +79,11 @@ Friend Class frmAddAddress
 							End If
 						End If
 					Else
-						Message(57, MsgBoxStyle.OkOnly, "", txtURL.Text)
+						Message(INVALID_PORT, MsgBoxStyle.OkOnly, "", txtURL.Text)
 						GoTo LeaveWithoutAdding
 					End If
 				Else
-					Message(57, MsgBoxStyle.OkOnly, "", txtURL.Text)
+					Message(INVALID_PORT, MsgBoxStyle.OkOnly, "", txtURL.Text)
 					GoTo LeaveWithoutAdding
 				End If
 			End If
@@ -113,7 +113,7 @@ Friend Class frmAddAddress
 					End If
 				End If
 			Else
-				Message(58, MsgBoxStyle.OkOnly, "", "")
+				Message(INVALID_IP_ADDRESS, MsgBoxStyle.OkOnly, "", "")
 			End If
 		End If
 LeaveWithoutAdding: 
@@ -121,7 +121,7 @@ LeaveWithoutAdding:
 		Exit Sub
 ' Any runtime error still closes the dialog.
 errHnd: 
-		Message(30, MsgBoxStyle.OkOnly, "", sURL)
+		Message(CANNOT_FIND_SITE, MsgBoxStyle.OkOnly, "", sURL)
 		ErrHnd("frmAddress-cmdOK.click - " & VB.Err.Description)
 		Resume LeaveWithoutAdding
 	End Sub
@@ -137,23 +137,23 @@ errHnd:
         End If
 
 		If TheLanguage = "EN" Then
-			Me.Text = Msg(28)
+			Me.Text = Msg(ADD_URL)
 			Me.RightToLeft = System.Windows.Forms.RightToLeft.No
-			cmdOK.Text = Msg(26)
-			cmdCancel.Text = Msg(25)
+			cmdOK.Text = Msg(OK_CAPTION)
+			cmdCancel.Text = Msg(CANCEL_CAPTION)
 			lblURL.Left = 0
 			txtURL.Left = VB6.TwipsToPixelsX(600)
 			txtURL.RightToLeft = System.Windows.Forms.RightToLeft.No
-			lblURL.Text = Msg(27)
+			lblURL.Text = Msg(ADDRESS_CAPTION)
 		Else
-			Me.Text = Msg(28)
+			Me.Text = Msg(ADD_URL)
 			Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
-			cmdOK.Text = Msg(26)
-			cmdCancel.Text = Msg(25)
+			cmdOK.Text = Msg(OK_CAPTION)
+			cmdCancel.Text = Msg(CANCEL_CAPTION)
 			lblURL.Left = VB6.TwipsToPixelsX(5880)
 			txtURL.Left = VB6.TwipsToPixelsX(120)
 			txtURL.RightToLeft = System.Windows.Forms.RightToLeft.Yes
-			lblURL.Text = Msg(27)
+			lblURL.Text = Msg(ADDRESS_CAPTION)
 			' The entry box stays left-to-right even in the Hebrew layout.
 			txtURL.RightToLeft = System.Windows.Forms.RightToLeft.No
 		End If

@@ -31,8 +31,8 @@ ehDialerr:
 			Case Else
 				Me.RightToLeft = 0
 		End Select
-		Me.Text = Msg(3)
-		cmdDial.Text = Msg(5)
+		Me.Text = Msg(DIALUP_FORM_CAPTION)
+		cmdDial.Text = Msg(CMD_DIAL_CAPTION)
 
 DialLoadDone:
 		Exit Sub

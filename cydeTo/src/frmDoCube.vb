@@ -10,12 +10,12 @@ Public Class frmDoCube
         i = 0
         ' Any failure, such as a missing file, is swallowed and the form still opens.
         Try
-            Me.Text = Msg(67)
+            Me.Text = Msg(MNU_CHECK_BLOCKED_ADDRESSES)
 
             f = New StreamReader(WELLAVIO_TEMP_PATH & "\ba.dat")
             ListBox1.Items.Clear()
 
-            btnClose.Text = Msg(100)
+            btnClose.Text = Msg(CLOSE_CAPTION)
 
 
             ' Shows at most the first 100 lines; ReadLine returns Nothing at end of file, ending

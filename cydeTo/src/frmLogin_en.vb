@@ -9,8 +9,8 @@ Friend Class frmLogin_en
 
 	Private Sub frmLogin_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Me.Text = cydeTo_APP_NAME()
-		cmdOK.Text = Msg(26)
-		cmdCancel.Text = Msg(25)
+		cmdOK.Text = Msg(OK_CAPTION)
+		cmdCancel.Text = Msg(CANCEL_CAPTION)
 		If TheLanguage = "HE" Then
 			Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
 		Else

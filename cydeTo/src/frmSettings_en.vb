@@ -73,9 +73,9 @@ L1:
 		
 		On Error GoTo L1
 		
-		Me.Text = Msg(45) '"Settings"
-		cmdOK.Text = Msg(26) '"OK"
-		cmdCancel.Text = Msg(25) '"Cancel"
+		Me.Text = Msg(MNU_TRAY_SETTINGS) '"Settings"
+		cmdOK.Text = Msg(OK_CAPTION) '"OK"
+		cmdCancel.Text = Msg(CANCEL_CAPTION) '"Cancel"
 		
 		Dim i As Short
         Dim LeftToRight As Boolean

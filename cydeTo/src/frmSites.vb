@@ -74,10 +74,10 @@ Friend Class frmSites
 				Select Case Site_As_String(1)
 					Case "UMS" ' User Message
 						WriteToLog("Comm-LoadSites - User Message  - " & Site_As_String(2))
-						Message(-1, MsgBoxStyle.OKOnly, Msg(92), Site_As_String(2))
+						Message(-1, MsgBoxStyle.OKOnly, Msg(MSG_MESSAGE), Site_As_String(2))
 					Case "URL" ' URL
 						' Addresses longer than 120 characters are never passed to the driver.
-						' They are reported through ErrHnd with the Msg(42) prefix.
+						' They are reported through ErrHnd with the Msg(URL_TOO_LONG) prefix.
 						If Len(Site_As_String(2)) <= 120 Then
 							' PortMode stays 2 when field 3 is absent, empty, or any value other
 							' than 0, 1 or 2. Val turns non-numeric text into 0, which gives
@@ -118,7 +118,7 @@ Friend Class frmSites
 								lblNmbAddresses.Text = NumOfAddresses
 							End If
 						Else
-							Url_for_reg_entry = Msg(42) & Site_As_String(2)
+							Url_for_reg_entry = Msg(URL_TOO_LONG) & Site_As_String(2)
 							Call ErrHnd(Url_for_reg_entry)
 						End If
 					Case "CFL" ' BLOCK_OFFENDING_PAGE
@@ -297,8 +297,8 @@ FaultHandlerLoadSites:
 	End Function
 	
 	Private Sub frmSites_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-		lblDownloading.Text = Msg(23)
-		lblAdresses.Text = Msg(104)
+		lblDownloading.Text = Msg(DOWNLOADING_SITES)
+		lblAdresses.Text = Msg(SITES_WERE_DOWNLOADED)
 	End Sub
 	
 	''' <summary>
