@@ -66,7 +66,7 @@ Friend Class FrmTray
 
             Resize_Renamed(NONE_OPTION)
 
-            AddTrayIcon(Me.Handle.ToInt32, GetIcon(NONE_OPTION), WELLAVIO_MESSAGE_TITLE)
+            AddTrayIcon(Me.Handle.ToInt32, GetIcon(CNST_CONNECTED), WELLAVIO_MESSAGE_TITLE)
 
             Timer1.Enabled = False
             JustLoaded = False
@@ -224,7 +224,7 @@ ErrHandler:
 
         lblMessage.Text = lblMessage.Text & vbNewLine
         Dim Wellavio_Path As String = Replace(WELLAVIO_TEMP_PATH & "\" & "Wellavio.log", "\\", "\")
-        Stream = Fs.OpenTextFile(Wellavio_Path, 1)
+        Stream = Fs.OpenTextFile(Wellavio_Path, ForReading)
         Dim OneLine As String
         While Not (Stream.AtEndOfStream)
             OneLine = Stream.ReadLine()
@@ -390,7 +390,7 @@ again1:
             gl_Password = NewPassword
             BlockVxd("Comm-mnuSwitchUser_Click")
 
-            If gl_UserAccess = 7777 Or gl_UserAccess = 7778 Or USER_OPEN_ALL_SITES Then
+            If gl_UserAccess = ACCESS_ADMIN Or gl_UserAccess = SUPER_ADMIN Or USER_OPEN_ALL_SITES Then
                 oVxD.Action(IO_CONTROL_CODE_ALLOW_ALL, 256, 256, 256, 256, 256, 255)
                 If Not NooVxDDr Then
                 End If
@@ -501,7 +501,7 @@ ErrHandler:
         TheOption = NONE_OPTION
 
         Resize_Renamed(0)
-        AddTrayIcon(Me.Handle.ToInt32, GetIcon(0), WELLAVIO_MESSAGE_TITLE)
+        AddTrayIcon(Me.Handle.ToInt32, GetIcon(CNST_CONNECTED), WELLAVIO_MESSAGE_TITLE)
 
         Me.Visible = False
         Timer1.Enabled = False
@@ -900,7 +900,7 @@ exit_sub:
         TheOption = NONE_OPTION
         Resize_Renamed(0)
 
-        AddTrayIcon(Me.Handle.ToInt32, GetIcon(0), WELLAVIO_MESSAGE_TITLE)
+        AddTrayIcon(Me.Handle.ToInt32, GetIcon(CNST_CONNECTED), WELLAVIO_MESSAGE_TITLE)
 
         Me.Visible = False
 
@@ -1101,7 +1101,7 @@ ErrHandler:
                     gl_BlockedHours = ""
                     TimerBlockedHours.Enabled = False
                     RemoveTrayIcon()
-                    AddTrayIcon(Me.Handle.ToInt32, GetIcon(CInt(NONE_OPTION)), WELLAVIO_MESSAGE_TITLE)
+                    AddTrayIcon(Me.Handle.ToInt32, GetIcon(CNST_CONNECTED), WELLAVIO_MESSAGE_TITLE)
 
                 End If
             End If

@@ -441,7 +441,7 @@ L1:
         ' Try to create the key with the provided default value.
         lValue = Utils.LongToStr(CInt(NewValue))
         ' Always writes exactly 4 bytes, whatever length the string from Utils.LongToStr has.
-        lResult = RegAPI.RegSetValueEx(tempHKEY, Subkey, 0, 4, CType(lValue, String), 4)
+        lResult = RegAPI.RegSetValueEx(tempHKEY, Subkey, 0, REG_DWORD, CType(lValue, String), 4)
 
         ' Close tempHKEY key without writing to it.
         Call RegAPI.RegCloseKey(tempHKEY)

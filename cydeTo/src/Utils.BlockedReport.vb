@@ -29,7 +29,7 @@ Partial Module Utils
 		Dim rdr As System.IO.StreamReader
 		Try
 
-			FilePath = GetSpecialFolderByCLSID(&H23) & "\cydeTo\blocked.txt"
+			FilePath = GetSpecialFolderByCLSID(CSIDL_COMMON_APPDATA) & "\cydeTo\blocked.txt"
 			fs = CreateObject("Scripting.FileSystemObject")
 			' If the file is missing, the user sees a message and the function returns True
 			' without sending.
@@ -44,9 +44,9 @@ Partial Module Utils
 
 			oShell = CreateObject("WScript.Shell")
 			rrr = CreateObject("WScript.Shell")
-            ' &H80000002 selects the machine-wide key; any other value reads the current user's
+            ' HKEY_LOCAL_MACHINE selects the machine-wide key; any other value reads the current user's
             ' key.
-            If gl_Registry_Type = &H80000002 Then
+            If gl_Registry_Type = Hkeys.HKEY_LOCAL_MACHINE Then
                 MyUserNumber = rrr.RegRead("HKEY_LOCAL_MACHINE\SOFTWARE\cydeto\LastLogin")
             Else
                 MyUserNumber = rrr.RegRead("HKEY_CURRENT_USER\SOFTWARE\cydeto\LastLogin")

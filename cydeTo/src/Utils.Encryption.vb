@@ -19,9 +19,9 @@ Partial Module Utils
         FrmTray.Resize_Renamed(0)
         FrmTray.Text = MsgTitre
         If MsgTitre = Msg(THE_COMPUTER_IS_NOT_CONNECTED) Then
-            AddTrayIcon(FrmTray.Handle.ToInt32, GetIcon(1), MsgTitre)
+            AddTrayIcon(FrmTray.Handle.ToInt32, GetIcon(CNST_NOT_CONNECTED), MsgTitre)
         Else
-            AddTrayIcon(FrmTray.Handle.ToInt32, GetIcon(0), MsgTitre)
+            AddTrayIcon(FrmTray.Handle.ToInt32, GetIcon(CNST_CONNECTED), MsgTitre)
         End If
         WriteToLog("(PutInTray): " & MsgTitre & "(" & Origin & ")", False)
         End_Wait()

@@ -152,7 +152,7 @@ DisplayER:
         temp = Replace(App_Path & "\Blocked_URLs", "\\", "\")
         ' Mode 2 (ForWriting) with create = True truncates any existing file. -2 uses the system
         ' default encoding.
-        ojs = oFSO.OpenTextFile(temp, 2, True, -2)
+        ojs = oFSO.OpenTextFile(temp, ForWriting, True, TristateUseDefault)
         ojs.Close()
 
 L0:
@@ -208,7 +208,7 @@ DisplayER:
 
         x = 0
 
-        oStream = FSO.OpenTextFile(App_Path & "\Blocked_URLs", 1, False, -2)
+        oStream = FSO.OpenTextFile(App_Path & "\Blocked_URLs", ForReading, False, TristateUseDefault)
         Do While Not oStream.AtEndOfStream
             strVal = oStream.ReadLine
             If Left(strVal, Len("URL : ")) = "URL : " Then

@@ -345,9 +345,9 @@ Err_rtn:
         ' In FileSystemObject, mode 8 appends to an existing file. Mode 2 with create True makes a
         ' new file, so earlier entries are never overwritten.
         If fso.FileExists(logFile) Then
-            f = fso.OpenTextFile(logFile, 8, False)
+            f = fso.OpenTextFile(logFile, ForAppending, False)
         Else
-            f = fso.OpenTextFile(logFile, 2, True)
+            f = fso.OpenTextFile(logFile, ForWriting, True)
         End If
 
         ' Each entry is one line, prefixed with the local time from Now.
@@ -376,9 +376,9 @@ Err_rtn:
             End If
             If AskUser Then
                 res = Message(MSG_EXIT_CYDETO, MsgBoxStyle.YesNo)
-                ' 1 is OK and 6 is Yes. Any other answer, including 0 from a failed Message call,
-                ' cancels before anything is changed.
-                If res <> 1 And res <> 6 Then
+                ' Any answer but OK or Yes, including 0 from a failed Message call, cancels before
+                ' anything is changed.
+                If res <> MsgBoxResult.Ok And res <> MsgBoxResult.Yes Then
                     End_App = False
                     Exit Function
                 End If

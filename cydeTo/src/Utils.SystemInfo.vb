@@ -7,10 +7,6 @@ Imports Microsoft.Win32
 Imports System.Math
 
 Partial Module Utils
-    Private Const VFT2_DRV_COMM As Short = 10
-
-    Private Const VS_FF_INFOINFERRED As Integer = 16
-
     ''' <summary>
     ''' Waits for the Inet transfer to finish, then checks that the file exists under
     ''' WELLAVIO_TEMP_PATH. A non-empty strFile2 names the file to look for instead of strFile. Returns
@@ -239,10 +235,10 @@ ErrHandler:
         WriteToLog("UTILS-SetLanguage - LCID " & tCountry, False)
 
         If OS.dwMajorVersion = 5 Or OS.dwMajorVersion = 6 Then
-            If tCountry = 1037 Then TheLanguage = "HE" : TheCountry = CStr(1037) 'Hebrew
-            If tCountry = 1033 Then TheLanguage = "EN" : TheCountry = CStr(1033) 'English (US)
-            If tCountry = 2057 Then TheLanguage = "EN" : TheCountry = CStr(2057) 'English (UK)
-            If tCountry = 1036 Then TheLanguage = "FR" : TheCountry = CStr(1036) 'French
+            If tCountry = COUNTRY_HEBREW Then TheLanguage = "HE" : TheCountry = CStr(COUNTRY_HEBREW) 'Hebrew
+            If tCountry = COUNTRY_ENGLISH_US Then TheLanguage = "EN" : TheCountry = CStr(COUNTRY_ENGLISH_US) 'English (US)
+            If tCountry = COUNTRY_ENGLISH_UK Then TheLanguage = "EN" : TheCountry = CStr(COUNTRY_ENGLISH_UK) 'English (UK)
+            If tCountry = COUNTRY_FRENCH Then TheLanguage = "FR" : TheCountry = CStr(COUNTRY_FRENCH) 'French
         Else
             TheLanguage = "HE" 'Windows 98 OS
         End If
@@ -497,13 +493,13 @@ ErrHandler:
         ' Constants defined in winver.h.
 
         VersionInformation.FileFlags = ""
-        If (file_info.dwFileFlags And 1) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Debug"
-        If (file_info.dwFileFlags And 2) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " PreRel"
-        If (file_info.dwFileFlags And 4) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Patched"
-        If (file_info.dwFileFlags And 8) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Private"
+        If (file_info.dwFileFlags And VS_FF_DEBUG) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Debug"
+        If (file_info.dwFileFlags And VS_FF_PRERELEASE) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " PreRel"
+        If (file_info.dwFileFlags And VS_FF_PATCHED) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Patched"
+        If (file_info.dwFileFlags And VS_FF_PRIVATEBUILD) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Private"
 
         If (file_info.dwFileFlags And VS_FF_INFOINFERRED) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Info"
-        If (file_info.dwFileFlags And &H20) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Special"
+        If (file_info.dwFileFlags And VS_FF_SPECIALBUILD) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Special"
         If (file_info.dwFileFlags And &H0) <> 0 Then VersionInformation.FileFlags = VersionInformation.FileFlags & " Unknown"
 
         ' Each flag is appended with a leading space, and Mid from 2 drops the first one: " Debug
@@ -514,17 +510,17 @@ ErrHandler:
         ' Constants defined in winver.h.
 
         Select Case file_info.dwFileOS
-            Case &H10001
+            Case VOS_DOS_WINDOWS16
                 VersionInformation.TargetOperatingSystem = "DOS-Win16"
-            Case &H10004
+            Case VOS_DOS_WINDOWS32
                 VersionInformation.TargetOperatingSystem = "DOS-Win32"
 
-            Case &H20002
+            Case VOS_OS216_PM16
                 VersionInformation.TargetOperatingSystem = "OS/2-16 PM-16"
-            Case &H30003
+            Case VOS_OS232_PM32
                 VersionInformation.TargetOperatingSystem = "OS/2-16 PM-32"
 
-            Case &H40004
+            Case VOS_NT_WINDOWS32
                 VersionInformation.TargetOperatingSystem = "NT-Win32"
 
             Case Else
@@ -535,43 +531,43 @@ ErrHandler:
         ' Constants defined in winver.h.
 
         Select Case file_info.dwFileType
-            Case 1
+            Case VFT_APP
                 VersionInformation.FileType = "App"
-            Case 2
+            Case VFT_DLL
                 VersionInformation.FileType = "DLL"
-            Case 3
+            Case VFT_DRV
                 VersionInformation.FileType = "Driver"
                 ' FileSubtype is set only for drivers, and subtype 10 corresponds to
                 ' VFT2_DRV_COMM. For other file types it keeps its initial value.
                 Select Case file_info.dwFileSubtype
-                    Case 1
+                    Case VFT2_DRV_PRINTER
                         VersionInformation.FileSubtype = "Printer drv"
-                    Case 2
+                    Case VFT2_DRV_KEYBOARD
                         VersionInformation.FileSubtype = "Keyboard drv"
-                    Case 3
+                    Case VFT2_DRV_LANGUAGE
                         VersionInformation.FileSubtype = "Language drv"
-                    Case 4
+                    Case VFT2_DRV_DISPLAY
                         VersionInformation.FileSubtype = "Display drv"
-                    Case 5
+                    Case VFT2_DRV_MOUSE
                         VersionInformation.FileSubtype = "Mouse drv"
-                    Case 6
+                    Case VFT2_DRV_NETWORK
                         VersionInformation.FileSubtype = "Network drv"
-                    Case 7
+                    Case VFT2_DRV_SYSTEM
                         VersionInformation.FileSubtype = "System drv"
-                    Case 8
+                    Case VFT2_DRV_INSTALLABLE
                         VersionInformation.FileSubtype = "Installable"
-                    Case 9
+                    Case VFT2_DRV_SOUND
                         VersionInformation.FileSubtype = "Sound drv"
-                    Case 10
+                    Case VFT2_DRV_COMM
                         VersionInformation.FileSubtype = "Comm drv"
-                    Case 0
+                    Case VFT2_UNKNOWN
                         VersionInformation.FileSubtype = "Unknown"
                 End Select
-            Case 4
+            Case VFT_FONT
                 VersionInformation.FileType = "Font"
-            Case 5
+            Case VFT_VXD
                 VersionInformation.FileType = "VxD"
-            Case 7
+            Case VFT_STATIC_LIB
                 VersionInformation.FileType = "Lib"
             Case Else
                 VersionInformation.FileType = "Unknown"

@@ -223,7 +223,7 @@ Const MODULE_ As String = "UTILS-"
 
         ' Reads Site1 to Site20 in order; the first empty entry stops the loop, so entries after a
         ' gap are ignored.
-        For j = 1 To 20
+        For j = 1 To MAX_SITES_IN_REGISTRY
             sSite = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "Site" & CStr(j))
             If sSite <> "" Then
                 sSite = QuickDecrypt(sSite)
@@ -305,7 +305,7 @@ Err_Handler:
 
         ' URLs longer than 120 characters are not added; an error with the URL is reported
         ' instead.
-        If Len(WELLAVIO_URL_INIT) <= 120 Then
+        If Len(WELLAVIO_URL_INIT) <= MAX_URL_LENGTH Then
             oVxD.AddURL(WELLAVIO_URL_INIT, 1, 1, 123)
 
             oVxD.AddURL(WELLAVIO_IP_INIT, 1, 1, 123)

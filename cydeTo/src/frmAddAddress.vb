@@ -45,7 +45,7 @@ Friend Class frmAddAddress
 				If ProxyFolder = 0 Then sURL = "www." & LCase(txtURL.Text)
 			End If
 			' Entries over 120 characters are reported and not passed to oVxD.AddURL.
-			If Len(sURL) > 120 Then
+			If Len(sURL) > MAX_URL_LENGTH Then
 				Message(URL_TOO_LONG, MsgBoxStyle.OkOnly, "", sURL)
 				GoTo LeaveWithoutAdding
 			Else
@@ -98,12 +98,12 @@ Friend Class frmAddAddress
 					'New 3.1.17 - single SOCK descriptor for IP to be enough
 					oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, ip1, ip2, ip3, ip4, 0, 255)
 					DoAdd = True
-					' Stores into the first empty Site1 to Site20; setting Cnt to 20 ends the
-					' loop.
-					For Cnt = 1 To 20
+					' Stores into the first empty Site1 to Site20; setting Cnt to the last slot ends
+					' the loop.
+					For Cnt = 1 To MAX_SITES_IN_REGISTRY
 						If RegistryHdl.VxdGetSetting("Software\", "cydeTo", "Site" & CStr(Cnt)) = "" Then
 							RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "Site" & CStr(Cnt), IPstr)
-							Cnt = 20
+							Cnt = MAX_SITES_IN_REGISTRY
 							DoAdd = False
 						End If
 					Next 

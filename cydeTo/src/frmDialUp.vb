@@ -27,9 +27,9 @@ ehDialerr:
 		' Hebrew gets right-to-left layout; every other language gets left-to-right.
 		Select Case TheLanguage
 			Case "HE"
-				Me.RightToLeft = 1
+				Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
 			Case Else
-				Me.RightToLeft = 0
+				Me.RightToLeft = System.Windows.Forms.RightToLeft.No
 		End Select
 		Me.Text = Msg(DIALUP_FORM_CAPTION)
 		cmdDial.Text = Msg(CMD_DIAL_CAPTION)

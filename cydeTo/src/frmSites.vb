@@ -78,7 +78,7 @@ Friend Class frmSites
 					Case "URL" ' URL
 						' Addresses longer than 120 characters are never passed to the driver.
 						' They are reported through ErrHnd with the Msg(URL_TOO_LONG) prefix.
-						If Len(Site_As_String(2)) <= 120 Then
+						If Len(Site_As_String(2)) <= MAX_URL_LENGTH Then
 							' PortMode stays 2 when field 3 is absent, empty, or any value other
 							' than 0, 1 or 2. Val turns non-numeric text into 0, which gives
 							' PortMode 1 with protocol 0.
