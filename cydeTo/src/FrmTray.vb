@@ -147,7 +147,6 @@ Friend Class FrmTray
         cmdOK.Text = Msg(CLOSE_WINDOW)
 
         Dim Wellavio_Exe As String
-        Dim System_Directory As String = ""
         If OS.dwMajorVersion = 5 Then 'Windows 2000, 2003, Windows XP, SBS 2003 (Small Business Server 2003)
             Fs = CreateObject("Scripting.FileSystemObject")
             Wellavio_Exe = Replace(App_Path() & "\Setup4.exe", "\\", "\")
@@ -159,7 +158,6 @@ Friend Class FrmTray
             End If
             Me.Refresh()
 
-            System_Directory = Constants_Renamed.System_Directory
             If Not Fs.FileExists(System_Directory & "\drivers\" & PASSTHRU_DRIVER) And Not Fs.FileExists(System_Directory & "\drivers\" & ALTERNATE_PASSTHRU_DRIVER) Then
                 Resize_Renamed(1)
                 lblMessage.Text = lblMessage.Text & "PT-101 failed" & vbNewLine
@@ -179,7 +177,6 @@ Friend Class FrmTray
             Else
                 lblMessage.Text = "S3-102 OK" & vbNewLine
             End If
-            System_Directory = Constants_Renamed.System_Directory
             If Not Fs.FileExists(System_Directory & "\" & PASSTHRU_DRIVER) And Not Fs.FileExists(System_Directory & "\" & ALTERNATE_PASSTHRU_DRIVER) Then
                 Resize_Renamed(1)
                 lblMessage.Text = lblMessage.Text & "PT-103 failed" & vbNewLine
@@ -190,12 +187,10 @@ Friend Class FrmTray
 
         End If
 
-        System_Directory = CheckPing(1, "", "")
-        lblMessage.Text = lblMessage.Text & System_Directory & vbNewLine
+        lblMessage.Text = lblMessage.Text & CheckPing(1, "", "") & vbNewLine
         Me.Refresh()
 
-        System_Directory = CheckConnectviaName()
-        lblMessage.Text = lblMessage.Text & System_Directory & vbNewLine
+        lblMessage.Text = lblMessage.Text & CheckConnectviaName() & vbNewLine
         Me.Refresh()
 
         lblMessage.Text = lblMessage.Text & Msg(END_OF_CHECKINGS)
@@ -427,15 +422,13 @@ ErrHandler:
 
     Public Sub mnuVersion_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuVersion.Click
 
-        Dim xs As String
         Try
             Resize_Renamed(1)
             lblMessage.Visible = True
             lblMessage.Text = lblMessage.Text & vbNewLine
             lblMessage.Text = lblMessage.Text & "A" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision
 
-            xs = System_Directory & "\VxDconnectorLP.dll"
-            lblMessage.Text = lblMessage.Text & vbNewLine & "V " & GetFileVersionInformation(xs)
+            lblMessage.Text = lblMessage.Text & vbNewLine & "V " & GetFileVersionInformation(System_Directory & "\VxDconnectorLP.dll")
 
             WriteToLog("Justload = false in mnuVersion_Click")
             JustLoaded = False
@@ -669,7 +662,7 @@ ErrHandler:
             ns = VB.Left(WELLAVIO_URL_INIT, Len(WELLAVIO_URL_INIT) - 1)
             RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "ServerName", ns)
         End If
-        CObj(oVxD).DisableURL("www.webfilter.example")
+        oVxD.DisableURL("www.webfilter.example")
 
         System.Threading.Thread.Sleep(1500)
         On Error Resume Next
@@ -716,7 +709,7 @@ ErrHandler:
         If ns = "" Then
             RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "ServerIP", IP_Wellavio0 & "." & IP_Wellavio1 & "." & IP_Wellavio2 & "." & IP_Wellavio3)
         End If
-        CObj(oVxD).EnableURL("www.webfilter.example")
+        oVxD.EnableURL("www.webfilter.example")
         System.Threading.Thread.Sleep(1500)
         If bPureNetEdition Then
             SetProxy(TheInet)
@@ -925,7 +918,7 @@ ErrHandler:
 
             If SELECTED_ISP > 0 Then
 
-                oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, Val(SERVERFILTERING_IP1), Val(SERVERFILTERING_IP2), Val(SERVERFILTERING_IP3), Val(SERVERFILTERING_IP4), 0, 255)
+                oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, SERVERFILTERING_IP1, SERVERFILTERING_IP2, SERVERFILTERING_IP3, SERVERFILTERING_IP4, 0, 255)
                 oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
 
                 SetProxy(TheInet)
@@ -981,10 +974,10 @@ ErrHandler:
 
             ' else NOT SELECED_ISP
 
-            For i = 1 To 4
+            For i = 1 To NUMBER_OF_ISPs
                 SetServerFilteringValues(i)
 
-                oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, Val(SERVERFILTERING_IP1), Val(SERVERFILTERING_IP2), Val(SERVERFILTERING_IP3), Val(SERVERFILTERING_IP4), 0, 255)
+                oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, SERVERFILTERING_IP1, SERVERFILTERING_IP2, SERVERFILTERING_IP3, SERVERFILTERING_IP4, 0, 255)
                 oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
 
                 SetProxy(TheInet)

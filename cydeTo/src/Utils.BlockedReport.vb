@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports REGISTERLSPCOMLib
 Imports System.Management
 Partial Module Utils
 
@@ -25,7 +24,6 @@ Partial Module Utils
 		Dim fs As Object
 		Dim oShell As Object
 		Dim oMsg As Object
-		Dim rrr As Object
 		Dim rdr As System.IO.StreamReader
 		Try
 
@@ -43,13 +41,12 @@ Partial Module Utils
 			End If
 
 			oShell = CreateObject("WScript.Shell")
-			rrr = CreateObject("WScript.Shell")
             ' HKEY_LOCAL_MACHINE selects the machine-wide key; any other value reads the current user's
             ' key.
             If gl_Registry_Type = Hkeys.HKEY_LOCAL_MACHINE Then
-                MyUserNumber = rrr.RegRead("HKEY_LOCAL_MACHINE\SOFTWARE\cydeto\LastLogin")
+                MyUserNumber = oShell.RegRead("HKEY_LOCAL_MACHINE\SOFTWARE\cydeto\LastLogin")
             Else
-                MyUserNumber = rrr.RegRead("HKEY_CURRENT_USER\SOFTWARE\cydeto\LastLogin")
+                MyUserNumber = oShell.RegRead("HKEY_CURRENT_USER\SOFTWARE\cydeto\LastLogin")
             End If
             oMsg = CreateObject("CDO.Message")
 			oMsg.Subject = "כתובות חסומות מגירסה 3 - " & MyUserNumber

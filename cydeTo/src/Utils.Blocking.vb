@@ -174,7 +174,6 @@ Partial Module Utils
 	Public Function CheckIfBlocked(Optional ByRef CheckServerFilteringOnly As Boolean = False) As Boolean
         Dim strPage As String
         Dim lngLoop As Short
-        Dim GateWayIP As Short
 
         On Error GoTo ErrHandler
 
@@ -187,7 +186,7 @@ Partial Module Utils
         If SERVER_FILTERING_MODE Then
             If CheckServerFilteringOnly Then
                 If SELECTED_ISP > 0 Then
-                    oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(CStr(SERVERFILTERING_IP1))), CInt(Val(CStr(SERVERFILTERING_IP2))), CInt(Val(CStr(SERVERFILTERING_IP3))), CInt(Val(CStr(SERVERFILTERING_IP4))), 0, 255)
+                    oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, SERVERFILTERING_IP1, SERVERFILTERING_IP2, SERVERFILTERING_IP3, SERVERFILTERING_IP4, 0, 255)
                     oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
                     SetProxy(TheInet)
                     strPage = TheInet.OpenURL(SERVERFILTERING_PAGEa)
@@ -226,9 +225,9 @@ Partial Module Utils
                     End If
                 End If
 
-                For lngLoop = 1 To 4
+                For lngLoop = 1 To NUMBER_OF_ISPs
                     SetServerFilteringValues(lngLoop)
-                    oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(CStr(SERVERFILTERING_IP1))), CInt(Val(CStr(SERVERFILTERING_IP2))), CInt(Val(CStr(SERVERFILTERING_IP3))), CInt(Val(CStr(SERVERFILTERING_IP4))), 0, 255)
+                    oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, SERVERFILTERING_IP1, SERVERFILTERING_IP2, SERVERFILTERING_IP3, SERVERFILTERING_IP4, 0, 255)
                     oVxD.AddURL(SERVERFILTERING_URL, 1, 1, 123)
                     SetProxy(TheInet)
                     strPage = TheInet.OpenURL(SERVERFILTERING_PAGEa)
@@ -282,7 +281,6 @@ Partial Module Utils
             End If
         End If
 
-        GateWayIP = 123
         CheckIfBlocked = True
 
         Start_Wait(Msg(CHECKING_BLOCKING))

@@ -190,10 +190,6 @@ ErrorHandler:
     Public Function EncryptText(ByRef strClear As String, ByRef strKey As String, Optional ByRef TheDate As String = "") As String
 
         Dim iLoop As Short
-        Dim lTextSize As Object
-        Dim lKeySize As Object
-        Dim lRet As Object
-        Dim lCipherSize As Object
         Dim b As Object
         Dim strCipher As Object
         Dim lPtr As Object
@@ -201,9 +197,6 @@ ErrorHandler:
         Dim lTextAsc As Object
         Dim lKeyAsc As Object
         Dim L As Object
-
-        strKey = strKey
-        strClear = strClear
 
         If strKey = "" Then
             ErrHnd(("Utils-EncryptText " & errKeyMissing.ToString & " Key Missing"))
@@ -305,10 +298,7 @@ ErrorHandler:
         Try
 
             Dim iLoop As Long
-            Dim lTextSize As Long
-            Dim lKeySize As Long
             Dim strKeyNumeric() As String
-            Dim lCipherSize As Long
             Dim lPtr As Long
             Dim lKeyPtr As Long
             Dim lCipherAsc() As Integer

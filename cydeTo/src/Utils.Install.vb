@@ -10,7 +10,6 @@ Partial Module Utils
         ' Returns False only when no package file is found or an exception is thrown.
         Dim FSO As Object
         Dim strFname As String
-        Dim RetVal As Integer
         Dim sOneLineCmd As String
 
         FSO = CreateObject("Scripting.FileSystemObject")
@@ -36,7 +35,7 @@ Partial Module Utils
             strArgs = " /x " & QUOTE_ & GetProductCode("NtvSrv") & QUOTE_ & " /quiet /l* " & QUOTE_ & MakeTempPath() & "\wellavio.txt" & QUOTE_
             sOneLineCmd = strCmd & strArgs
             WriteToLog("UTILS-InstallviaMSI - (2) " & sOneLineCmd, False)
-            RetVal = DoProcess("", System.Diagnostics.ProcessWindowStyle.Hidden, 200000, strCmd, strArgs)
+            DoProcess("", System.Diagnostics.ProcessWindowStyle.Hidden, 200000, strCmd, strArgs)
 
             strCmd = "msiexec.exe"
             strArgs = " /i " & QUOTE_
@@ -46,12 +45,9 @@ Partial Module Utils
             strArgs = strArgs & "\x.txt" & QUOTE_
             WriteToLog("UTILS-InstallviaMSI - InstallviaMSI(3) " & strArgs, False)
 
-            sOneLineCmd = strCmd & strArgs
-            strCmd = "msiexec.exe"
-
             ' Waits at most 200000 ms (200 s). After that the call returns and msiexec keeps
             ' running.
-            RetVal = DoProcess("", System.Diagnostics.ProcessWindowStyle.Hidden, 200000, strCmd, strArgs)
+            DoProcess("", System.Diagnostics.ProcessWindowStyle.Hidden, 200000, strCmd, strArgs)
 
             FSO = Nothing
             InstallviaMSI = True
@@ -169,7 +165,6 @@ DisplayER:
     Public Function ScanAndUnblock(ByRef pInfo As PROCESS_INFORMATION) As Boolean
 		On Error GoTo DisplayER
         Dim oFSO As Object
-        Dim lResult As Integer
 
         oFSO = CreateObject("Scripting.FileSystemObject")
         ScanAndUnblock = False
@@ -179,7 +174,7 @@ DisplayER:
         strArgs = " /" & QuickEncrypt("SCAN_PASSWORD_PLACEHOLDER", "ENCRYPTION_KEY_PLACEHOLDER")
 
         If oFSO.FileExists(App_Path & "\ScanURLs3.exe") Then
-            lResult = DoProcess("", System.Diagnostics.ProcessWindowStyle.Normal, 2000, strCmd, strArgs)
+            DoProcess("", System.Diagnostics.ProcessWindowStyle.Normal, 2000, strCmd, strArgs)
         Else
             MsgBox("Cannot Launch Discovering Application")
         End If
@@ -278,7 +273,7 @@ DisplayER:
     '--------------------------------------------------------------------------------
     Public Function QueryAutoStartMode() As Boolean
         ' Only the exact string "1" enables autostart. A missing or other value disables it.
-        AUTOSTART_MODE = IIf((VxdGetSetting("Software\", "cydeTo", "AutoStart") = "1"), True, False)
+        AUTOSTART_MODE = (VxdGetSetting("Software\", "cydeTo", "AutoStart") = "1")
     End Function
 
     Public Function SetAutoStartMode() As Boolean
@@ -401,7 +396,6 @@ DisplayER:
     'REM CurrentVersion\Run
     '---------------------------------------------------------------------------
     Public Function SetRegRunAtStartup(ByRef AppEXEName As String, Optional ByVal Mode As Integer = 1) As Boolean
-		On Error GoTo DisplayER
 		On Error GoTo DisplayER
 
         mRegTool.hKey = gl_Registry_Type

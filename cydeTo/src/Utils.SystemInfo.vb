@@ -145,8 +145,8 @@ ErrHandler:
     Private Function CheckPreviousUpdateForSuccess() As Boolean
 
         Dim tstrUpdate As String
-        Dim tstrUpdate2() As String
-        Dim tstrUpdate3() As String
+        Dim tstrUpdateParts() As String
+        Dim tstrVersionParts() As String
 
         On Error GoTo ErrHandler
 
@@ -163,22 +163,22 @@ ErrHandler:
                 Exit Function
             End If
 
-            tstrUpdate2 = Split(tstrUpdate, ",")
-            tstrUpdate3 = Split(tstrUpdate2(1), ".")
+            tstrUpdateParts = Split(tstrUpdate, ",")
+            tstrVersionParts = Split(tstrUpdateParts(1), ".")
 
 
             ' A version part without a dot gives False.
-            If UBound(tstrUpdate3) < 1 Then
+            If UBound(tstrVersionParts) < 1 Then
                 Exit Function
             End If
 
-            If IsDate(tstrUpdate2(0)) Then
-                If DatePart(DateInterval.Day, CDate(tstrUpdate2(0))) = DatePart(DateInterval.Day, Now) Then
-                    If DatePart(DateInterval.Month, CDate(tstrUpdate2(0))) = DatePart(DateInterval.Month, Now) Then
-                        If DatePart(DateInterval.Year, CDate(tstrUpdate2(0))) = DatePart(DateInterval.Year, Now) Then
+            If IsDate(tstrUpdateParts(0)) Then
+                If DatePart(DateInterval.Day, CDate(tstrUpdateParts(0))) = DatePart(DateInterval.Day, Now) Then
+                    If DatePart(DateInterval.Month, CDate(tstrUpdateParts(0))) = DatePart(DateInterval.Month, Now) Then
+                        If DatePart(DateInterval.Year, CDate(tstrUpdateParts(0))) = DatePart(DateInterval.Year, Now) Then
 
-                            If CDbl(tstrUpdate3(0)) <> My.Application.Info.Version.Major Or _
-                               CDbl(tstrUpdate3(1)) <> My.Application.Info.Version.Minor Then
+                            If CDbl(tstrVersionParts(0)) <> My.Application.Info.Version.Major Or _
+                               CDbl(tstrVersionParts(1)) <> My.Application.Info.Version.Minor Then
                                 CheckPreviousUpdateForSuccess = False
                                 Exit Function
                             End If
@@ -192,8 +192,8 @@ ErrHandler:
 
             ' Whatever the stored date, the result rests on this comparison. CDbl drops leading
             ' zeros, so a stored "3.07" matches version 3.7.
-            If CDbl(tstrUpdate3(0)) <> My.Application.Info.Version.Major Or _
-               CDbl(tstrUpdate3(1)) <> My.Application.Info.Version.Minor Then
+            If CDbl(tstrVersionParts(0)) <> My.Application.Info.Version.Major Or _
+               CDbl(tstrVersionParts(1)) <> My.Application.Info.Version.Minor Then
                 CheckPreviousUpdateForSuccess = False
                 Exit Function
             End If
@@ -221,14 +221,13 @@ ErrHandler:
     Public Sub SetLanguage()
 
         Dim tCountry As Integer
-        Dim tJunk As String
+        Dim tLanguage As String
 
         'v3.13B - reinstated defaults
         'Language dictated by Country Setting.
         'if country setting <> Hebrew or English then default to English
         TheLanguage = "EN"
 
-        tJunk = String.Empty
         tCountry = GetUserDefaultLangID()
 
 
@@ -249,11 +248,11 @@ ErrHandler:
 
         'Language dictated by user selection in Admin section of the application 
 
-        tJunk = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "Language")
+        tLanguage = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "Language")
 
         ' A non-empty Language value in the registry overrides the locale choice, whatever it
         ' holds.
-        If tJunk <> "" Then TheLanguage = tJunk
+        If tLanguage <> "" Then TheLanguage = tLanguage
 
     End Sub
 

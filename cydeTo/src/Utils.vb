@@ -131,7 +131,6 @@ Const MODULE_ As String = "UTILS-"
         Dim sSite As String
         Dim sRAS As String
         Dim j As Short
-        Dim RaU As Boolean
 
         Init = enum_init_result.Success
 
@@ -157,9 +156,9 @@ Const MODULE_ As String = "UTILS-"
 
         sServerIP = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "ServerIP")
         If sServerIP = "" Or sServerIP = "0.0.0.0" Then
-            RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "ServerIP", "" & IP_Wellavio0 & "." & IP_Wellavio1 & "." & IP_Wellavio2 & "." & IP_Wellavio3 & "")
+            RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "ServerIP", IP_Wellavio0 & "." & IP_Wellavio1 & "." & IP_Wellavio2 & "." & IP_Wellavio3)
         Else
-            WriteToLog("" & MODULE_ & "-Init " & " - " & sServerIP, False)
+            WriteToLog(MODULE_ & "-Init " & " - " & sServerIP, False)
         End If
 
         sServerName = RegistryHdl.VxdGetSetting("Software\", "cydeTo", "ServerName")
@@ -168,17 +167,17 @@ Const MODULE_ As String = "UTILS-"
             ' fail and ends Init through Err_Handler.
             RegistryHdl.VxdSaveSetting("Software\", "cydeTo", "ServerName", Left(WELLAVIO_URL_INIT, Len(WELLAVIO_URL_INIT) - 1))
         Else
-            WriteToLog("" & MODULE_ & "-Init " & " - ServerName " & sServerName, False)
+            WriteToLog(MODULE_ & "-Init " & " - ServerName " & sServerName, False)
         End If
 
         ' True only when Dial is exactly "1"; a missing Dial was saved as "1" above.
-        g_DialDefault = VB.IIf(bDial = "1", True, False)
+        g_DialDefault = (bDial = "1")
 
         oVxD.Init()
         ' Time-based key, e.g. 10:30:15 gives 10*1111 + 30*60 + 15 = 12925; it is sent to the
         ' filter before any other action.
         gl_LSP_key = Now.Hour * 1111 + Now.Minute * 60 + Now.Second
-        ErrHnd("" & MODULE_ & "-Init " & " Set gl_LSP_Key")
+        ErrHnd(MODULE_ & "-Init " & " Set gl_LSP_Key")
         oVxD.Action(IO_CONTROL_SET_GLOBAL_KEY, gl_LSP_key, 0, 0, 0, 0, 0)
 
         Call EnableWellavioSite()
@@ -229,7 +228,7 @@ Const MODULE_ As String = "UTILS-"
                 sSite = QuickDecrypt(sSite)
                 Debug.Print(sSite)
 
-                WriteToLog("" & MODULE_ & "-Init " & " - Site: " & sSite & "", False)
+                WriteToLog(MODULE_ & "-Init " & " - Site: " & sSite, False)
 
                 If Left(sSite, 3) = "IP:" Then
                     If Not oVxD Is Nothing And Len(sSite) > 3 Then
@@ -249,7 +248,7 @@ Const MODULE_ As String = "UTILS-"
                         oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT, 0, 0, 0, 0, CInt(Right(sSite, Len(sSite) - 5)), 255)
                     End If
                 Else
-                    WriteToLog("" & MODULE_ & "-Init " & " Added site " & sSite, False)
+                    WriteToLog(MODULE_ & "-Init " & " Added site " & sSite, False)
                     oVxD.AddURL(sSite, 1, 1, 123)
                 End If
 
@@ -265,7 +264,7 @@ Const MODULE_ As String = "UTILS-"
             ' The site is allowed before it is opened, so the browser can reach it.
             oVxD.AddURL(sRAS, 1, 1, 123)
             System.Diagnostics.Process.Start(sRAS)
-            Call WriteToLog("" & MODULE_ & "-Init " & " - RegisterSite: " & sRAS, False)
+            Call WriteToLog(MODULE_ & "-Init " & " - RegisterSite: " & sRAS, False)
         End If
 
 
@@ -274,9 +273,8 @@ Const MODULE_ As String = "UTILS-"
         ' anything further.
         If SERVER_FILTERING_MODE Or AUTOSTART_MODE Then
 
-            RaU = True
-            If Not CheckIfBlocked(RaU) Then
-                Call WriteToLog("" & MODULE_ & "-Init " & " - " & Msg(THE_COMPUTER_IS_NOT_CONNECTED), False)
+            If Not CheckIfBlocked(True) Then
+                Call WriteToLog(MODULE_ & "-Init " & " - " & Msg(THE_COMPUTER_IS_NOT_CONNECTED), False)
 
                 THE_COMPUTER_IS_NOT_CONNECTED_STATE = True
                 Call PutinTray("Utils-Init", Msg(THE_COMPUTER_IS_NOT_CONNECTED))
@@ -293,7 +291,7 @@ Exit_Handler:
 Err_Handler:
         ' Any runtime error in Init is logged and returns error_exit_with_message; the remaining
         ' steps are skipped.
-        ErrHnd("" & MODULE_ & "-Init " & Err.Description)
+        ErrHnd(MODULE_ & "-Init " & Err.Description)
         Init = enum_init_result.error_exit_with_message
         Resume Exit_Handler
     End Function
@@ -301,7 +299,7 @@ Err_Handler:
     Public Sub EnableWellavioSite()
 
         On Error GoTo Err_Handler
-        WriteToLog("" & MODULE_ & "-EnableeWellavioSite ", False)
+        WriteToLog(MODULE_ & "-EnableeWellavioSite ", False)
 
         ' URLs longer than 120 characters are not added; an error with the URL is reported
         ' instead.
@@ -321,7 +319,7 @@ Exit_Handler:
         Exit Sub
 Err_Handler:
 
-        ErrHnd("" & MODULE_ & "-EnableeWellavioSite " & Err.Description)
+        ErrHnd(MODULE_ & "-EnableeWellavioSite " & Err.Description)
 
         Resume Exit_Handler
     End Sub

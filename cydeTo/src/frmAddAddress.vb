@@ -18,7 +18,7 @@ Friend Class frmAddAddress
 		Dim ip2 As Integer
 		Dim ip3 As Integer
 		Dim ip4 As Integer
-		Dim ProxyFolder As Object
+		Dim Position As Object
 		Dim DoAdd As Boolean
 		Dim sURL As String
 		Dim IPstr As String
@@ -26,8 +26,6 @@ Friend Class frmAddAddress
 		Dim KeyP As String
 		Dim Key(,) As String
 
-		Dim FileSystemObject As Object
-		FileSystemObject = CreateObject("Scripting.FileSystemObject")
 		On Error GoTo errHnd
 		' The URL branch needs the option visible as well, so a hidden URL option never takes it.
 		If optURL.Item(0).Checked = True And optURL.Item(0).Visible = True Then
@@ -35,14 +33,14 @@ Friend Class frmAddAddress
 			'Call the OLE server
 			IPstr = Trim(txtURL.Text)
 			txtURL.Text = QuickDecrypt(IPstr)
-			ProxyFolder = InStr(txtURL.Text, "//")
-			If ProxyFolder > 0 Then
-				sURL = VB.Right(txtURL.Text, Len(txtURL.Text) - ProxyFolder - 1)
+			Position = InStr(txtURL.Text, "//")
+			If Position > 0 Then
+				sURL = VB.Right(txtURL.Text, Len(txtURL.Text) - Position - 1)
 			Else
 				sURL = txtURL.Text
 				' in case of not entering http:// and starting with www address
-				ProxyFolder = InStr(LCase(txtURL.Text), "www.")
-				If ProxyFolder = 0 Then sURL = "www." & LCase(txtURL.Text)
+				Position = InStr(LCase(txtURL.Text), "www.")
+				If Position = 0 Then sURL = "www." & LCase(txtURL.Text)
 			End If
 			' Entries over 120 characters are reported and not passed to oVxD.AddURL.
 			If Len(sURL) > MAX_URL_LENGTH Then

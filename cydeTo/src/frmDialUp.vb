@@ -13,8 +13,7 @@ Friend Class frmDialUp
 
 		' start new dialup session
 		On Error GoTo ehDialerr
-		Dim x As Integer
-        x = Shell("start /wait Rundll32.exe rnaui.dll,RnaDial " & Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemString(cmbDialNames, cmbDialNames.SelectedIndex), AppWinStyle.MaximizedFocus)
+        Shell("start /wait Rundll32.exe rnaui.dll,RnaDial " & Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemString(cmbDialNames, cmbDialNames.SelectedIndex), AppWinStyle.MaximizedFocus)
 		Exit Sub
 ehDialerr: 
         ErrHnd("frmDialup-C lick " & Err.Description)

@@ -77,16 +77,10 @@ L1:
 		cmdOK.Text = Msg(OK_CAPTION) '"OK"
 		cmdCancel.Text = Msg(CANCEL_CAPTION) '"Cancel"
 		
-		Dim i As Short
-        Dim LeftToRight As Boolean
 		If TheLanguage = "HE" Then
 			Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
-            LeftToRight = True
-			i = 1
 		Else
 			Me.RightToLeft = System.Windows.Forms.RightToLeft.No
-            LeftToRight = False
-			i = 0
 			' At 15 twips per pixel (96 DPI), these are 264 and 120 pixels.
 			cmdCancel.Left = VB6.TwipsToPixelsX(3960)
 			cmdOK.Left = VB6.TwipsToPixelsX(1800)

@@ -15,7 +15,7 @@ Friend Class frmSites
 	Public Function LoadSites(ByRef Mode As Short, ByVal Recover As Boolean) As Boolean
 		
 		Dim Site_As_String() As String
-		Dim SizeSiteString() As String
+		Dim AddressParts() As String
 		
 		Dim lngI As Integer
 		Dim lport As Integer
@@ -23,7 +23,6 @@ Friend Class frmSites
 		Dim protocol As Short
 		Dim blnResult As Boolean
 		Dim NumOfAddresses As Integer
-		Dim Url_for_reg_entry As String
 		
 		
 		Dim Array_Split() As String
@@ -109,7 +108,7 @@ Friend Class frmSites
 								If InStr(Site_As_String(2), "mail.google") > 0 Then
 									WriteToLog(Site_As_String(2) & " : blocking mode: " & lport)
 								End If
-								oVxD.AddURL((Site_As_String(2)), protocol, PortMode, lport)
+								oVxD.AddURL(Site_As_String(2), protocol, PortMode, lport)
 								NumOfAddresses = NumOfAddresses + 1
 								lblAdresses.Visible = True
 								lblNmbAddresses.Visible = True
@@ -118,8 +117,7 @@ Friend Class frmSites
 								lblNmbAddresses.Text = NumOfAddresses
 							End If
 						Else
-							Url_for_reg_entry = Msg(URL_TOO_LONG) & Site_As_String(2)
-							Call ErrHnd(Url_for_reg_entry)
+							Call ErrHnd(Msg(URL_TOO_LONG) & Site_As_String(2))
 						End If
 					Case "CFL" ' BLOCK_OFFENDING_PAGE
 						WriteToLog("Comm-LoadSites -  BLOCK_OFFENDING_PAGE ")
@@ -160,49 +158,42 @@ Friend Class frmSites
 									oVxD.Action(IO_CONTROL_REPORT_VISITED_SITES, 0, 0, 0, 0, 0, 0)
 									IS_BLACK_LIST = True
 									oVxD.Action(IO_CONTROL_SET_ACTIVE_LIST, 1, 0, 0, 0, 0, 255)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RBL", 1)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RWL", 0)
+									VxdSaveSetting("Software\", "cydeTo", "RBL", 1)
+									VxdSaveSetting("Software\", "cydeTo", "RWL", 0)
 								End If
 								If Val(Site_As_String(2)) = 2 Then 'ACL_REMOTE_WHITE_LIST
 									IS_REMOTE_WHITE_LIST = True
 									oVxD.Action(IO_CONTROL_SET_ACTIVE_LIST, 2, 0, 0, 0, 0, 255)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RWL", 1)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RBL", 0)
+									VxdSaveSetting("Software\", "cydeTo", "RWL", 1)
+									VxdSaveSetting("Software\", "cydeTo", "RBL", 0)
 								End If
 								If Val(Site_As_String(2)) = 3 Then
 									IS_REMOTE_GRAY_LIST = True
 									oVxD.Action(IO_CONTROL_SET_ACTIVE_LIST, 3, 0, 0, 0, 0, 255)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RGL", 1)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RBL", 0)
-									Url_for_reg_entry = "Software\"
-									VxdSaveSetting(Url_for_reg_entry, "cydeTo", "RWL", 0)
+									VxdSaveSetting("Software\", "cydeTo", "RGL", 1)
+									VxdSaveSetting("Software\", "cydeTo", "RBL", 0)
+									VxdSaveSetting("Software\", "cydeTo", "RWL", 0)
 								End If
 								WriteToLog("Comm-LoadSites -  ACTIVE_LIST " & Val(Site_As_String(2)))
 							End If
 						End If
 					Case "SIT"
-						SizeSiteString = Split(Site_As_String(2), ".")
+						AddressParts = Split(Site_As_String(2), ".")
 						' Only dotted four-part values are applied. A shorter or longer value is
 						' silently ignored.
-						If UBound(SizeSiteString) = 3 Then
-							WriteToLog("Comm-LoadSites - SITE_STRING" & SizeSiteString(0) & " " & SizeSiteString(1) & " " & SizeSiteString(2) & " " & SizeSiteString(3))
+						If UBound(AddressParts) = 3 Then
+							WriteToLog("Comm-LoadSites - SITE_STRING" & AddressParts(0) & " " & AddressParts(1) & " " & AddressParts(2) & " " & AddressParts(3))
 							If Not oVxD Is Nothing Then
-								oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
+								oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(AddressParts(0))), CInt(Val(AddressParts(1))), CInt(Val(AddressParts(2))), CInt(Val(AddressParts(3))), 0, 255)
 							End If
 						End If
 					Case "BLK"
-						SizeSiteString = Split(Site_As_String(2), ".")
-						If UBound(SizeSiteString) = 3 Then
-							WriteToLog("Comm-LoadSites - (2) " & SizeSiteString(0) & " " & SizeSiteString(1) & " " & SizeSiteString(2) & " " & SizeSiteString(3))
+						AddressParts = Split(Site_As_String(2), ".")
+						If UBound(AddressParts) = 3 Then
+							WriteToLog("Comm-LoadSites - (2) " & AddressParts(0) & " " & AddressParts(1) & " " & AddressParts(2) & " " & AddressParts(3))
 							If Not oVxD Is Nothing Then
 								' Only the first and second dotted parts reach the driver.
-								oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT, CInt(Val(SizeSiteString(0))), 0, 0, 0, CInt(Val(SizeSiteString(1))), 255)
+								oVxD.Action(IO_CONTROL_ADD_PROTOCOL_AND_PORT, CInt(Val(AddressParts(0))), 0, 0, 0, CInt(Val(AddressParts(1))), 255)
 							End If
 						End If
 					Case "PRT"
@@ -215,16 +206,16 @@ Friend Class frmSites
 						oVxD.Action(IO_CONTROL_BLOCK_DRIVER, 0, 0, 0, 0, 0, 0)
 						WriteToLog("LoadSites: Blocking all", True)
 					Case "CTLAD" ' STR_IO_CONTROL_CODE_ADD
-						SizeSiteString = Split(Site_As_String(2), ".")
+						AddressParts = Split(Site_As_String(2), ".")
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_ADD")
-						If Not oVxD Is Nothing And UBound(SizeSiteString) = 3 Then
-							oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 255)
+						If Not oVxD Is Nothing And UBound(AddressParts) = 3 Then
+							oVxD.Action(IO_CONTROL_CODE_ADD_IPADDR, CInt(Val(AddressParts(0))), CInt(Val(AddressParts(1))), CInt(Val(AddressParts(2))), CInt(Val(AddressParts(3))), 0, 255)
 						End If
 					Case "CTLRMV" ' STR_IO_CONTROL_CODE_REMOVE
-						SizeSiteString = Split(Site_As_String(2), ".")
+						AddressParts = Split(Site_As_String(2), ".")
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_REMOVE")
-						If Not oVxD Is Nothing And UBound(SizeSiteString) = 3 Then
-							oVxD.Action(IO_CONTROL_CODE_REMOVE, CInt(Val(SizeSiteString(0))), CInt(Val(SizeSiteString(1))), CInt(Val(SizeSiteString(2))), CInt(Val(SizeSiteString(3))), 0, 0)
+						If Not oVxD Is Nothing And UBound(AddressParts) = 3 Then
+							oVxD.Action(IO_CONTROL_CODE_REMOVE, CInt(Val(AddressParts(0))), CInt(Val(AddressParts(1))), CInt(Val(AddressParts(2))), CInt(Val(AddressParts(3))), 0, 0)
 						End If
 					Case "CTLRMA" ' STR_IO_CONTROL_CODE_REMOVE_ALL
 						WriteToLog("Comm-LoadSites - STR_IO_CONTROL_CODE_REMOVE_ALL")
@@ -288,10 +279,8 @@ ContinueLoadSites:
 		Exit Function
 		
 FaultHandlerLoadSites: 
-		Url_for_reg_entry = Err.Description
 		blnResult = True
-		Url_for_reg_entry = "frmSites-LoadSites " & Url_for_reg_entry
-		Call ErrHnd(Url_for_reg_entry)
+		Call ErrHnd("frmSites-LoadSites " & Err.Description)
 		Resume ContinueLoadSites
 		
 	End Function
