@@ -29,7 +29,6 @@ internal class DirtyWords
     public static void Init()
     {
         string lg = null;
-        Exception ex = null;
         lg = "DirtyWords::Init " ;
         int debstage = 0;
         
@@ -37,9 +36,8 @@ internal class DirtyWords
         {
             permissionToGetDictionary = new System.Threading.Mutex();
         }
-        catch (Exception e)
+        catch (Exception ex)
         {
-            ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
         }
 
@@ -47,7 +45,6 @@ internal class DirtyWords
 
     public static string[] BadWordsUTF16() {
         string lg, res = null;
-        Exception ex = null;
         System.Net.WebRequest req = null;
         System.Net.WebResponse resp = null;
         System.IO.StreamReader sr = null;
@@ -100,9 +97,8 @@ internal class DirtyWords
 
             return badWordsListUTF16;
         }
-        catch (Exception e)
+        catch (Exception ex)
         {
-            ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
             if (sr != null)
                 sr.Close();
@@ -118,11 +114,8 @@ internal class DirtyWords
     public static string[] BadWordsListUTF16UrlEncoded()
     {
         string lg;
-        Exception ex = null;
         List<string> lst = null;
-        string[] tokutf16 = null;
-        string encoded;
-        string bw;
+        string[] badWords = null;
 
         lg = "DirtyWords::BadWordsListUTF16UrlEncoded ";
         int debstage = 0;
@@ -135,21 +128,16 @@ internal class DirtyWords
                 return badWordsListUTF16UrlEncoded;
             
             lst = new List<string>();
-            tokutf16 = BadWordsUTF16();
-            for (int i = 0; i < tokutf16.Length; i++)
-            {
-                bw = tokutf16[i];
-                encoded = HttpUtility.UrlEncode(bw);
-                lst.Add(encoded);
-            }
+            badWords = BadWordsUTF16();
+            for (int i = 0; i < badWords.Length; i++)
+                lst.Add(HttpUtility.UrlEncode(badWords[i]));
             badWordsListUTF16UrlEncoded = lst.ToArray();
             contentlog("Made a new dictionary of encoded bad words.");
 
             return badWordsListUTF16UrlEncoded;
         }
-        catch (Exception e)
+        catch (Exception ex)
         {
-            ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
         }
 
@@ -158,22 +146,12 @@ internal class DirtyWords
 
     public static string CleanUrl(string origUrl)
     {
-        string lg, x, xx, modifiedUrl, url, piece, cleanPiece, msg;
+        string lg, encodedWord, wordPattern, modifiedUrl, url, piece, cleanPiece, msg;
         string[] badWords;
         List<string> foundWords;
         string dirtyWordRegexPattern;
         System.Text.RegularExpressions.MatchCollection dirtyWordMatches;
         bool found;
-        Exception ex = null;
-
-        modifiedUrl = null;
-        foundWords = null;
-        badWords = null;
-        x = null;
-        xx = null;
-        dirtyWordRegexPattern = null;
-        dirtyWordMatches = null;
-        url = null;
 
         lg = "DirtyWords::CleanUrl ";
         int debstage = 0;
@@ -185,19 +163,19 @@ internal class DirtyWords
             badWords = BadWordsListUTF16UrlEncoded();
             for (int i = 0; i < badWords.Length; i++)
             {
-                x = badWords[i];
+                encodedWord = badWords[i];
 
                 // The prefix and suffix groups are URL-encoded so they compare against encoded URL
                 // text; the encoder's %7c and %3f are turned back into | and ? so they still act
                 // as regex syntax.
-                xx = HttpUtility.UrlEncode("(מ|ש|ה|ו|כ|ל|ב)?").Replace("%7c", "|").Replace("%3f", "?")
-                    + System.Text.RegularExpressions.Regex.Escape(x).Replace("\\+", "(\\+|_|%20)")
+                wordPattern = HttpUtility.UrlEncode("(מ|ש|ה|ו|כ|ל|ב)?").Replace("%7c", "|").Replace("%3f", "?")
+                    + System.Text.RegularExpressions.Regex.Escape(encodedWord).Replace("\\+", "(\\+|_|%20)")
                     + HttpUtility.UrlEncode("(s|es|יות|י|יים|ית|ים|ות)?").Replace("%7c", "|").Replace("%3f", "?");
 
                 // A match must be bounded by the start or end of the URL, a non-word character, or
                 // a percent-escape below %90, so the word is not matched inside a longer word or
                 // in the middle of a multi-byte escape.
-                dirtyWordRegexPattern = "(^|[^\\w%]|%[0-8][0-9a-f])" + xx + "([^\\w%]|%[0-8][0-9a-f]|$)";
+                dirtyWordRegexPattern = "(^|[^\\w%]|%[0-8][0-9a-f])" + wordPattern + "([^\\w%]|%[0-8][0-9a-f]|$)";
                 System.Text.RegularExpressions.Regex regex = new System.Text.RegularExpressions.Regex(dirtyWordRegexPattern,
                         System.Text.RegularExpressions.RegexOptions.IgnoreCase);
                 dirtyWordMatches = regex.Matches(modifiedUrl);
@@ -208,7 +186,7 @@ internal class DirtyWords
                     piece = modifiedUrl.Substring(m.Index, m.Length);
                     // Only the word itself is replaced inside the matched piece, so the boundary
                     // characters on either side are kept.
-                    cleanPiece = System.Text.RegularExpressions.Regex.Replace(piece, xx, "x:cydeto", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+                    cleanPiece = System.Text.RegularExpressions.Regex.Replace(piece, wordPattern, "x:cydeto", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
                     // String.Replace changes every copy of the piece in the URL, not just the one
                     // at m.Index.
                     url = url.Replace(piece, cleanPiece);
@@ -219,7 +197,7 @@ internal class DirtyWords
                 if (url != modifiedUrl)
                 {
                     found = true;
-                    foundWords.Add(x);
+                    foundWords.Add(encodedWord);
                     modifiedUrl = url;
                 }
             }
@@ -237,9 +215,8 @@ internal class DirtyWords
             // An empty string means nothing was found; null means an error occurred.
             return "";
         }
-        catch (Exception e)
+        catch (Exception ex)
         {
-            ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
         }
 
@@ -248,12 +225,8 @@ internal class DirtyWords
 
     public static string CleanHtmlWipeOutPictures(string origHtml)
     {
-        string modifiedHtml, x;
-        Exception ex = null;
+        string modifiedHtml, pathChar;
         string lg = null;
-
-        modifiedHtml = null;
-        x = null;
 
         lg = "DirtyWords::CleanHtmlWipeOutPictures ";
         int debstage = 0;
@@ -274,24 +247,23 @@ internal class DirtyWords
                     ".src=''", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 
             //don't absorb attribute >, ', ", @, #, ( , ).
-            x = "[^\\<\\>\"'&@#\\(\\)=\\|\\?\\s]";
+            pathChar = "[^\\<\\>\"'&@#\\(\\)=\\|\\?\\s]";
 
             // Renames the image extension to "not" inside parentheses, double quotes or single
             // quotes. For example "(pic.gif)" becomes "(pic.not)", so the picture will not load.
-            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, @"\((?<path>" + x + "+?\\.)(gif|jpg|png|bmp|jpeg)\\)",
+            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, @"\((?<path>" + pathChar + "+?\\.)(gif|jpg|png|bmp|jpeg)\\)",
                     "(${path}not)", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 
-            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, "\"(?<path>" + x + "+?\\.)(gif|jpg|png|bmp|jpeg)\"",
+            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, "\"(?<path>" + pathChar + "+?\\.)(gif|jpg|png|bmp|jpeg)\"",
                     "\"${path}not\"", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 
-            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, "'(?<path>" + x + "+?\\.)(gif|jpg|png|bmp|jpeg)'",
+            modifiedHtml = System.Text.RegularExpressions.Regex.Replace(modifiedHtml, "'(?<path>" + pathChar + "+?\\.)(gif|jpg|png|bmp|jpeg)'",
                     "'${path}not'", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
 
             return modifiedHtml;
         }
-        catch (Exception e)
+        catch (Exception ex)
         {
-            ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
         }
 
@@ -301,7 +273,6 @@ internal class DirtyWords
     public static TextFilterResult TextFilter(string origHtml, string url)
     {
         string newHtml = null;
-        Exception ex = null;
         string lg = null;
         string[] badWords;
         List<string> foundBadWords;
@@ -309,13 +280,10 @@ internal class DirtyWords
         Dictionary<char, List<string>> wordsToStartWithLetter;
         Dictionary<string, bool> foundWord;
         bool startOfBadWord;
-        string regexString, regexString2, msg;
+        string attributeChar, wordPattern, msg;
         System.Text.RegularExpressions.Regex r;
         System.Text.RegularExpressions.MatchCollection mc;
 
-        wordsToStartWithLetter = null;
-        badWords = null;
-        foundWord = null;
         lg = "DirtyWords::TextFilter ";
 
         int debstage = 0;
@@ -339,19 +307,19 @@ internal class DirtyWords
             }
 
             foundWord = new Dictionary<string, bool>();
-            foreach (string x in BadWordsUTF16())
-                foundWord[x] = false;
+            foreach (string badWord in badWords)
+                foundWord[badWord] = false;
 
             // Quick scan: mark the bad words whose first part occurs somewhere in the text.
-            string xdoc = origHtml.ToUpper();
-            for (int i = 0; i < xdoc.Length; i++)
+            string upperHtml = origHtml.ToUpper();
+            for (int i = 0; i < upperHtml.Length; i++)
             {
-                if (!wordsToStartWithLetter.ContainsKey(xdoc[i]))
+                if (!wordsToStartWithLetter.ContainsKey(upperHtml[i]))
                     continue;
 
-                foreach (string hebrewWord in wordsToStartWithLetter[xdoc[i]])
+                foreach (string word in wordsToStartWithLetter[upperHtml[i]])
                 {
-                    string badWord = hebrewWord.ToUpper();
+                    string badWord = word.ToUpper();
                     // Only the text before the first space is compared. Multi-word entries are
                     // therefore marked when their first word appears, and the full regex below
                     // decides whether they really match.
@@ -359,7 +327,7 @@ internal class DirtyWords
                         badWord = badWord.Substring(0, badWord.IndexOf(' '));
                     startOfBadWord = true;
                     for (int j = 0; j < badWord.Length; j++)
-                        if (i + j >= xdoc.Length || badWord[j] != xdoc[i + j])
+                        if (i + j >= upperHtml.Length || badWord[j] != upperHtml[i + j])
                         {
                             startOfBadWord = false;
                             break;
@@ -367,7 +335,7 @@ internal class DirtyWords
                     // Every word of the group that starts at position i is marked, so a longer
                     // word is not hidden by a shorter one that begins it.
                     if (startOfBadWord)
-                        foundWord[hebrewWord] = true;
+                        foundWord[word] = true;
                 }
             }
 
@@ -378,43 +346,39 @@ internal class DirtyWords
 
             foundBadWords = new List<string>();
 
-            string[] s1 = BadWordsUTF16();
-
-            for (int k = 0; k < s1.Length; k++)
+            for (int k = 0; k < badWords.Length; k++)
             {
-                string badWord = s1[k];
+                string badWord = badWords[k];
 
                 // Words not marked by the quick scan skip the costly regex build and match.
                 if (!foundWord[badWord])
                     continue;
 
-                regexString2 = "\\b" + "[משהוכלב]?"
+                wordPattern = "\\b" + "[משהוכלב]?"
                     + System.Text.RegularExpressions.Regex.Escape(badWord).Replace("\\ ", "[\\s_][ה]?")
                     + "(s|es|יות|י|יים|ית|ים|ות)?"
                     + "\\b";
 
-                r = new System.Text.RegularExpressions.Regex(regexString2,
+                r = new System.Text.RegularExpressions.Regex(wordPattern,
                     System.Text.RegularExpressions.RegexOptions.IgnoreCase);
                 // Matches are counted on the original text, while the replacements build up in
                 // newHtml.
                 mc = r.Matches(origHtml);
                 if (mc.Count > 0)
                 {
-                    int foundHinum = mc.Count;
-
                     //this string is displayed in the logfile
-                    foundBadWords.Add(badWord + "(" + foundHinum + ")");
+                    foundBadWords.Add(badWord + "(" + mc.Count + ")");
 
                     dirtyWordCount += mc.Count;
                     // Each hit, with its prefix and suffix, becomes the -xסx- marker, which the
                     // passes below expand into wider blanks.
-                    newHtml = System.Text.RegularExpressions.Regex.Replace(newHtml, regexString2, "-xסx-",
+                    newHtml = System.Text.RegularExpressions.Regex.Replace(newHtml, wordPattern, "-xסx-",
                         System.Text.RegularExpressions.RegexOptions.IgnoreCase);
                 }
             }
 
             // Blank out marked words inside attributes, then each marked word with up to five words around it.
-            regexString =
+            attributeChar =
                 "([^\\<\\>\"'&@#\\(\\)=\\|\\?\\s]|_)";
 
             // Inside title or value attributes, the whole stretch from the opening quote to the
@@ -422,7 +386,7 @@ internal class DirtyWords
             newHtml = System.Text.RegularExpressions.Regex.Replace(newHtml,
                     "(?<before>(title|value)=[\"'][^\"']*)\\-xסx\\-(?<after>[^\"']*[\"'])", "-----");
             newHtml = System.Text.RegularExpressions.Regex.Replace(newHtml,
-                    "(?<before>(href|src|alt)=[\"']" + regexString + "*)\\-xסx\\-(?<after>" + regexString + "*[\"'])", "-----");
+                    "(?<before>(href|src|alt)=[\"']" + attributeChar + "*)\\-xסx\\-(?<after>" + attributeChar + "*[\"'])", "-----");
             // Replaces the marker together with up to five words on each side. For example "a b
             // -xסx- c" becomes "-----".
             newHtml = System.Text.RegularExpressions.Regex.Replace(newHtml,
@@ -441,9 +405,8 @@ internal class DirtyWords
 
             return new TextFilterResult(newHtml, dirtyWordCount);
         }
-        catch (Exception e)
+        catch (Exception ex)
         {
-            ex = e;
             contentlog(lg + " debstage:" + debstage + " Error: " + ex.Message);
         }
 
