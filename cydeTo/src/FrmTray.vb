@@ -448,7 +448,7 @@ ErrHandler:
         If TheMinutes > 1440 Then
 
             TheMinutes = 0
-            CheckUpdate(1, 0, 0)
+            CheckUpdate(True, 0, 0)
         End If
 
     End Sub
